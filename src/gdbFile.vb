@@ -1,0 +1,29 @@
+Imports System.Text.RegularExpressions
+Public Class gdbFile
+    Public TrackName, EventName, GrandPrixName, VenueName As String
+    Private gdbFileContents As String
+    Public Sub New(ByVal gdbPath As String)
+        gdbFileContents = My.Computer.FileSystem.ReadAllText(gdbPath)
+        Dim pair, var, value As String
+        For Each pair In Regex.Split(gdbFileContents, vbCrLf)
+            If pair.Contains("=") Then
+                var = pair.Split("=")(0).Trim
+                value = pair.Split("=")(1).Trim
+                Select Case var.ToLower
+                    Case "trackname"
+                        TrackName = value
+                        Exit Select
+                    Case "eventname"
+                        EventName = value
+                        Exit Select
+                    Case "grandprixname"
+                        GrandPrixName = value
+                        Exit Select
+                    Case "venuename"
+                        VenueName = value
+                        Exit Select
+                End Select
+            End If
+        Next
+    End Sub
+End Class
