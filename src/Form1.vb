@@ -108,7 +108,7 @@ Public Class Form1
         If defGetmodUrl = "bad%20auth" Then
             MsgBox("Your username and password needs updating.")
             Settings.ShowDialog()
-            If defGetmodUrl = "bad%20auth" Then
+            If defGetmodUrl = "bad auth" Then
                 Me.Close()
                 Exit Sub
             End If
@@ -1071,7 +1071,7 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
 
             Next
             cmpInfo.AppendLine("NumTrackFiles=" & locs.Count)
-            For Each loc In locs
+            For Each loc As String In locs
                 cmpInfo.AppendLine(loc)
             Next
 
