@@ -408,15 +408,15 @@ Public Class Form1
                 If line.ToLower.Split("=")(1) = defGetmodUrl.ToLower Then
                     Exit Sub
                 End If
-                out.AppendLine("Orig" & line)
-                out.AppendLine("URL=" & defGetmodUrl)
+                out.Append("Orig" & line & vbCrLf)
+                out.Append("URL=" & defGetmodUrl & vbCrLf)
             Else
-                If line <> "" Then out.AppendLine(line)
+                If line <> "" Then out.Append(line & vbCrLf)
             End If
         Next
         If Not urlFound Then
-            out.AppendLine("URL=" & defGetmodUrl)
-            out.AppendLine("OrigUrl=<nourl>")
+            out.Append("URL=" & defGetmodUrl & vbCrLf)
+            out.Append("OrigUrl=<nourl>" & vbCrLf)
         End If
         FileIO.FileSystem.WriteAllText(mftFilePath, out.ToString, False, System.Text.Encoding.ASCII)
     End Sub
@@ -431,10 +431,10 @@ Public Class Form1
             ElseIf line.ToLower.StartsWith("origurl=") Then
                 origUrlFound = True
                 If line.ToLower.Split("=")(1) <> "<nourl>" Then
-                    out.AppendLine("URL=" & line.Split("=")(1))
+                    out.Append("URL=" & line.Split("=")(1) & vbCrLf)
                 End If
             Else
-                If line <> "" Then out.AppendLine(line)
+                If line <> "" Then out.Append(line & vbCrLf)
             End If
         Next
         If origUrlFound Then FileIO.FileSystem.WriteAllText(mftFilePath, out.ToString, False, System.Text.Encoding.ASCII)
@@ -540,10 +540,10 @@ Public Class Form1
                         End If
                         inComp = True
                         multiCmpInfoFile = New StringBuilder
-                        multiCmpInfoFile.AppendLine(line)
+                        multiCmpInfoFile.Append(line & vbCrLf)
                     Else
                         If inComp = True Then
-                            multiCmpInfoFile.AppendLine(line)
+                            multiCmpInfoFile.Append(line & vbCrLf)
                         End If
                     End If
                 Next
@@ -991,10 +991,10 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
                             End If
                             inComp = True
                             multiCmpInfoFile = New StringBuilder
-                            multiCmpInfoFile.AppendLine(line)
+                            multiCmpInfoFile.Append(line & vbCrLf)
                         Else
                             If inComp = True Then
-                                multiCmpInfoFile.AppendLine(line)
+                                multiCmpInfoFile.Append(line & vbCrLf)
                             End If
                         End If
                     Next

@@ -54,16 +54,16 @@ Public Class vmod
     End Sub
 
     Private Sub vmod_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
-        Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Example Author\GetModMgr")
+        Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr")
         Dim names() As String
         ' The Mods key must already exist, or GetSubKeyNames is called on Nothing.
-        names = Registry.CurrentUser.OpenSubKey("Software\Example Author\GetModMgr\Mods").GetSubKeyNames
+        names = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods").GetSubKeyNames
         For Each x In names
             cbMods.Items.Add(x)
         Next
         ' Setting Text to a listed name selects that item, which loads its fields through
         ' cbMods_SelectedIndexChanged.
-        cbMods.Text = Registry.CurrentUser.OpenSubKey("Software\Example Author\GetModMgr", True).GetValue("lastMod")
+        cbMods.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr", True).GetValue("lastMod")
     End Sub
 
     Private Sub bBrowse_Click(sender As System.Object, e As System.EventArgs) Handles bBrowse.Click
@@ -79,16 +79,16 @@ Public Class vmod
     End Sub
 
     Private Sub cbMods_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cbMods.SelectedIndexChanged
-        Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Example Author\GetModMgr", True)
+        Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr", True)
         reg.SetValue("lastMod", cbMods.Text)
-        tbAuth.Text = Registry.CurrentUser.OpenSubKey("Software\Example Author\GetModMgr\Mods\" & cbMods.Text, True).GetValue("author")
-        tbDesc.Text = Registry.CurrentUser.OpenSubKey("Software\Example Author\GetModMgr\Mods\" & cbMods.Text, True).GetValue("desc")
-        tbOutFolder.Text = Registry.CurrentUser.OpenSubKey("Software\Example Author\GetModMgr\Mods\" & cbMods.Text, True).GetValue("filepath")
-        tbrFmPath.Text = Registry.CurrentUser.OpenSubKey("Software\Example Author\GetModMgr\Mods\" & cbMods.Text, True).GetValue("rfmpath")
-        tbIconPath.Text = Registry.CurrentUser.OpenSubKey("Software\Example Author\GetModMgr\Mods\" & cbMods.Text, True).GetValue("iconpath")
-        tbURL.Text = Registry.CurrentUser.OpenSubKey("Software\Example Author\GetModMgr\Mods\" & cbMods.Text, True).GetValue("url")
+        tbAuth.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("author")
+        tbDesc.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("desc")
+        tbOutFolder.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("filepath")
+        tbrFmPath.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("rfmpath")
+        tbIconPath.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("iconpath")
+        tbURL.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("url")
 
-        version = Registry.CurrentUser.OpenSubKey("Software\Example Author\GetModMgr\Mods\" & cbMods.Text, True).GetValue("version")
+        version = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("version")
         ' A missing value falls back to "1.0", which never matches today's prefix, so the bare
         ' date is used.
         If version = Nothing Then
@@ -115,7 +115,7 @@ Public Class vmod
 
     Private Sub bDelete_Click(sender As System.Object, e As System.EventArgs) Handles bDelete.Click
         Try
-            Registry.CurrentUser.DeleteSubKey("Software\Example Author\GetModMgr\Mods\" & cbMods.Text)
+            Registry.CurrentUser.DeleteSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text)
             cbMods.Items.Remove(cbMods.Text)
             ' If no items remain, index 0 throws and the empty Catch ignores it.
             cbMods.SelectedIndex = 0

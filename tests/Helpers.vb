@@ -1,0 +1,95 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports rFactor2_Mod_Manager_Plus
+Imports rFactor2_Mod_Manager_Plus.My
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' Shared set-up for the tests: the account that test.sh gives the GetMod stand-in, a fresh registry
+' and DataPath, and a timer that answers the modal dialogs which the code under test opens.
+Module Helpers
+    Public Const User As String = "tester", Password As String = "secret"
+    Public Const DownloadAddress As String = "http://getmod.zensalia-racing.example/dl/tester"
+    Public Const WorkingDirKey As String = "Software\Image Space Incorporated\rFactor2 Mod Manager\Working Dir"
+
+    Function NewDataPath(Optional ByVal withInstalled As Boolean = True) As String
+        Dim dataPath As String = Path.Combine(Path.GetTempPath, "mmtests", Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dataPath)
+        If withInstalled Then Directory.CreateDirectory(Path.Combine(dataPath, "Installed"))
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Return dataPath
+    End Function
+
+    Sub ResetRegistry(ByVal loggedIn As Boolean, ByVal ParamArray dataPaths As String())
+        Registry.CurrentUser.DeleteSubKeyTree("Software\Zalmevia Brisabex", False)
+        Registry.CurrentUser.DeleteSubKeyTree("Software\Image Space Incorporated", False)
+        If loggedIn Then
+            Registry.CurrentUser.CreateSubKey("Software\Zalmevia Brisabex\GetModMgr").SetValue("user", User)
+            Registry.CurrentUser.CreateSubKey("Software\Zalmevia Brisabex\GetModMgr").SetValue("password", Password)
+        End If
+        For i As Integer = 0 To dataPaths.Length - 1
+            Registry.CurrentUser.CreateSubKey(WorkingDirKey).SetValue("File" & (i + 1), dataPaths(i))
+        Next
+    End Sub
+
+    ' Writes a CRLF manifest under <dataPath>\<folder>; returns its path.
+    Function WriteMft(ByVal dataPath As String, ByVal folder As String, ByVal fileName As String, ByVal ParamArray lines As String()) As String
+        Dim dir As String = Path.Combine(dataPath, folder)
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, fileName), String.Join(vbCrLf, lines) & vbCrLf)
+        Return Path.Combine(dir, fileName)
+    End Function
+
+    Function Component(ByVal dataPath As String, ByVal kind As String, ByVal name As String, ByVal type As Integer, ByVal sig As String) As String
+        Return WriteMft(dataPath, Path.Combine("Installed", kind, name, "1.0"), name & ".mft",
+                        "Name=" & name, "Version=1.0", "Type=" & type, "Author=tests", "URL=http://orig.example/" & name, "Signature=" & sig, "MASFile=" & name & ".mas")
+    End Function
+
+    Function MultiCmpMod(ByVal dataPath As String, ByVal name As String, ByVal ParamArray components As String()) As String
+        Dim lines As New List(Of String) From {"[Mod]", "Name=" & name, "Version=2.0", "Type=13", "Signature=MOD" & name, "RFM=" & name & ".rfm 0"}
+        For Each cmp As String In components
+            lines.AddRange({"[Component]", "Name=" & cmp.Split(":"c)(0), "Version=1.0", "Type=" & cmp.Split(":"c)(1)})
+        Next
+        Return WriteMft(dataPath, "Manifests", name & "_20.mft", lines.ToArray)
+    End Function
+
+    ' Shows a fresh main window (the program's default instance), as the program starts it.
+    Function StartMain() As Form1
+        MyProject.Forms.Form1 = Nothing
+        MyProject.Forms.Settings = Nothing
+        Dim main As Form1 = MyProject.Forms.Form1
+        main.Show()
+        Return main
+    End Function
+
+    Function Listed(ByVal main As Form1) As List(Of String)
+        Dim rows As New List(Of String)
+        For Each item As ListViewItem In main.lvComponents.Items
+            rows.Add(String.Join("|", item.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text)))
+        Next
+        Return rows
+    End Function
+
+    Sub SelectOnly(ByVal list As ListView, ByVal text As String)
+        For Each item As ListViewItem In list.Items
+            item.Selected = (item.Text = text)
+        Next
+    End Sub
+
+    ' Answers the modal dialogs that open from now on, one step each, in order.
+    Sub Answer(ByVal ParamArray steps As Action(Of Form)())
+        Dim pending As New Queue(Of Action(Of Form))(steps)
+        Dim seen As New List(Of Form)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim dialog As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not seen.Contains(f))
+                                   If dialog Is Nothing Then Return
+                                   seen.Add(dialog)
+                                   If pending.Count = 1 Then timer.Stop()
+                                   pending.Dequeue()(dialog)
+                               End Sub
+        timer.Start()
+    End Sub
+
+    Public ReadOnly CloseIt As Action(Of Form) = Sub(f) f.Close()
+End Module
