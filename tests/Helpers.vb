@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Net
 Imports Microsoft.Win32
 Imports rFactor2_Mod_Manager_Plus
 Imports rFactor2_Mod_Manager_Plus.My
@@ -92,4 +93,32 @@ Module Helpers
     End Sub
 
     Public ReadOnly CloseIt As Action(Of Form) = Sub(f) f.Close()
+
+    ' Answers the folder dialog (Mono's FolderBrowserDialog) with the given folder.
+    Function ChooseFolder(ByVal folder As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim tree As TreeView = f.Controls.OfType(Of TreeView).First
+                   tree.GetType.GetProperty("SelectedPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(tree, folder)
+                   CType(f.AcceptButton, Button).PerformClick()
+               End Sub
+    End Function
+
+    Function Service(ByVal page As String) As String
+        Return "http://getmod.zensalia-racing.example/json/" & page & "?user=" & User & "&pass=" & Password
+    End Function
+
+    Sub Register(ByVal sig As String, ByVal desc As String, ByVal ParamArray urls As String())
+        Dim json As String = "[" & String.Join(",", urls.Select(Function(u) "{""url"":""" & u & """,""enabled"":1,""downloads"":""0""}")) & "]"
+        Call New WebClient().UploadString(Service("updatereg.php") & "&sig=" & sig & "&desc=" & desc & "&cat=Vehicle&version=1.0", json)
+    End Sub
+
+    ' Opens sig's download address as a player would; the stand-in redirects to a URL it doesn't serve.
+    Sub Download(ByVal sig As String, Optional ByVal agent As String = "Mozilla/5.0")
+        Dim client As New WebClient
+        client.Headers("User-Agent") = agent
+        Try
+            client.DownloadString(DownloadAddress & "?sig=" & sig)
+        Catch ex As WebException
+        End Try
+    End Sub
 End Module

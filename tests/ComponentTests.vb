@@ -1,0 +1,97 @@
+Imports System.IO
+Imports System.Net
+Imports rFactor2_Mod_Manager_Plus
+
+Public Class ComponentTests
+    <Fact>
+    Public Sub ListsInstalledComponentsAndPointsRegisteredOnesAtTheDownloadAddress()
+        Dim dataPath As String = NewDataPath()
+        Dim car As String = Component(dataPath, "Vehicles", "J3 Car", 2, "J3CAR")
+        Component(dataPath, "Locations", "J3 Track", 1, "J3TRACK")
+        Component(dataPath, "HUD", "J3 Hud", 4, "J3HUD")
+        Register("J3CAR", "J3 Car", "http://files.example/j3car.rfcmp")
+        Download("J3CAR")
+        ResetRegistry(True, dataPath)
+        Dim main As Form1 = StartMain()
+
+        Assert.Equal({"J3 Car|1.0|Vehicle|Yes|1", "J3 Track|1.0|Location|No|0"}, Listed(main))
+        Assert.Contains("URL=" & DownloadAddress & vbCrLf, File.ReadAllText(car))
+        Assert.Contains("OrigURL=http://orig.example/J3 Car" & vbCrLf, File.ReadAllText(car))
+        main.bRefresh.PerformClick()
+        Assert.Equal({"J3 Car|1.0|Vehicle|Yes|1", "J3 Track|1.0|Location|No|0"}, Listed(main))
+
+        main.tbSearch.Text = "TRACK"
+        Assert.Equal({"J3 Track|1.0|Location|No|0"}, Listed(main))
+        main.tbSearch.Text = ""
+
+        SelectOnly(main.lvComponents, "J3 Car")
+        main.bUnReg.PerformClick()
+        Assert.Equal({"J3 Car|1.0|Vehicle|No|0", "J3 Track|1.0|Location|No|0"}, Listed(main))
+        Assert.Contains("URL=http://orig.example/J3 Car" & vbCrLf, File.ReadAllText(car))
+        Assert.DoesNotContain("OrigURL", File.ReadAllText(car))
+        main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub RegisteredOnlyListsTheAccountsRegistrationsAndUnregisters()
+        Dim dataPath As String = NewDataPath()
+        Register("J4ONE", "J4 One", "http://files.example/j4one.rfcmp")
+        Register("J4TWO", "J4 Two", "http://files.example/j4two.rfcmp")
+        Download("J4TWO")
+        ResetRegistry(True, dataPath)
+        Dim main As Form1 = StartMain()
+        main.tbSearch.Text = "j4"
+
+        main.cbInstalledOnly.Checked = False
+        Assert.Equal({"J4 One|1.0|Vehicle|Yes|0", "J4 Two|1.0|Vehicle|Yes|1"}, Listed(main))
+        Assert.False(main.bExport.Enabled)
+        Assert.False(main.bPackager.Enabled)
+
+        SelectOnly(main.lvComponents, "J4 One")
+        main.bUnReg.PerformClick()
+        Assert.Equal({"J4 Two|1.0|Vehicle|Yes|1"}, Listed(main))
+        main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TestUrlCopiesTheDownloadAddressWithTheSignature()
+        Dim dataPath As String = NewDataPath()
+        Component(dataPath, "Vehicles", "J7 Car", 2, "J7CAR")
+        Register("J7CAR", "J7 Car", "http://files.example/j7car.rfcmp")
+        ResetRegistry(True, dataPath)
+        Dim main As Form1 = StartMain()
+        SelectOnly(main.lvComponents, "J7 Car")
+
+        Try
+            main.bCopyURL.PerformClick()
+        Catch ex As ComponentModel.Win32Exception
+            ' Mono starts no browser for an address.
+        End Try
+        Assert.Equal(DownloadAddress & "?sig=J7CAR", Clipboard.GetText())
+        main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ColumnSorterOrdersAscendingDescendingOrNotAtAll()
+        Dim sorter As New ListViewColumnSorter With {.SortColumn = 1}
+        Dim a As New ListViewItem({"x", "alpha"}), b As New ListViewItem({"y", "Beta"})
+        Assert.Equal(0, sorter.Compare(a, b))
+        sorter.Order = SortOrder.Ascending
+        Assert.True(sorter.Compare(a, b) < 0)
+        sorter.Order = SortOrder.Descending
+        Assert.True(sorter.Compare(a, b) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub ManifestParsingStopsAtTheComponentsOfAModButReadsAllOfAnOldLayout()
+        Dim modFile As New mftFile("", "[Mod]" & vbCrLf & "Name=Mod" & vbCrLf & "Type=13" & vbCrLf & "RFM=mod.rfm 0" & vbCrLf & "[Component]" & vbCrLf & "Name=Car")
+        Assert.Equal("Mod", modFile.name)
+        Assert.Equal(13, modFile.type)
+        Assert.Equal("mod.rfm", modFile.rfm)
+
+        Dim oldFile As New mftFile("", "Name=Car" & vbCrLf & "Type=2" & vbCrLf & "[Component]" & vbCrLf & "Version=1.5" & vbCrLf & "MASFile=car.mas 1")
+        Assert.Equal("Car", oldFile.name)
+        Assert.Equal("1.5", oldFile.version)
+        Assert.Equal("car.mas 1", oldFile.rawMasLines(1))
+    End Sub
+End Class
