@@ -578,6 +578,7 @@ Public Class Form1
                             selectedMfts.Add((cbWorkingPath.Text & "\Installed\Shared\" & cmpInfo.name & "\" & cmpInfo.version & "\" & cmpInfo.name & ".mft").ToLower)
                     End Select
                 Next
+                selectedMfts = selectedMfts.ConvertAll(Function(mftPath) mftPath.Replace("\", Path.DirectorySeparatorChar))
                 tbSearch.Text = ""
                 For Each lvI2 As ListViewItem In lvComponents.Items
                     If selectedMfts.Contains(lvI2.Tag.ToString.ToLower) Then
@@ -1030,6 +1031,7 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
                         End Select
                     Next
 
+                    selectedMfts = selectedMfts.ConvertAll(Function(mftPath) mftPath.Replace("\", Path.DirectorySeparatorChar))
                     tbSearch.Text = ""
                     For Each lvItem As ListViewItem In lvComponents.Items
                         If selectedMfts.Contains(lvItem.Tag.ToString.ToLower) Then

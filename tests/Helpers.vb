@@ -21,7 +21,10 @@ Module Helpers
         Return dataPath
     End Function
 
+    ' Also drops the answers that a failed test left waiting.
     Sub ResetRegistry(ByVal loggedIn As Boolean, ByVal ParamArray dataPaths As String())
+        waiting.ForEach(Sub(t) t.Dispose())
+        waiting.Clear()
         Registry.CurrentUser.DeleteSubKeyTree("Software\Zalmevia Brisabex", False)
         Registry.CurrentUser.DeleteSubKeyTree("Software\Image Space Incorporated", False)
         If loggedIn Then
@@ -77,17 +80,26 @@ Module Helpers
         Next
     End Sub
 
-    ' Answers the modal dialogs that open from now on, one step each, in order.
+    ' Answers the modal dialogs that open from now on, one step each, in order; a step may open the
+    ' next dialog itself.
     Sub Answer(ByVal ParamArray steps As Action(Of Form)())
-        Dim pending As New Queue(Of Action(Of Form))(steps)
-        Dim seen As New List(Of Form)
+        AnswerNext(steps, New List(Of Form))
+    End Sub
+
+    Private ReadOnly waiting As New List(Of Timer)
+
+    Private Sub AnswerNext(ByVal steps As Action(Of Form)(), ByVal seen As List(Of Form))
+        If steps.Length = 0 Then Return
         Dim timer As New Timer With {.Interval = 50}
+        waiting.Add(timer)
         AddHandler timer.Tick, Sub()
                                    Dim dialog As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not seen.Contains(f))
                                    If dialog Is Nothing Then Return
+                                   timer.Dispose()
+                                   waiting.Remove(timer)
                                    seen.Add(dialog)
-                                   If pending.Count = 1 Then timer.Stop()
-                                   pending.Dequeue()(dialog)
+                                   AnswerNext(steps.Skip(1).ToArray, seen)
+                                   steps(0)(dialog)
                                End Sub
         timer.Start()
     End Sub

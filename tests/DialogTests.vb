@@ -1,0 +1,112 @@
+Imports System.IO
+Imports System.Net
+Imports rFactor2_Mod_Manager_Plus
+
+Public Class DialogTests
+    <Fact>
+    Public Sub DownloadUrlsDialogListsEditsAndSendsTheUrlsOrUnregistersWhenEmpty()
+        Dim dataPath As String = NewDataPath()
+        Component(dataPath, "Vehicles", "J5 Car", 2, "J5CAR")
+        Register("J5CAR", "", "http://files.example/j5-old.rfcmp")
+        ResetRegistry(True, dataPath)
+        Dim main As Form1 = StartMain()
+        SelectOnly(main.lvComponents, "J5 Car")
+        Dim listed As New List(Of String)
+        Answer(Sub(f)
+                   Dim dialog As URLs = f
+                   listed.AddRange(dialog.lvURLs.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(1).Text))
+                   dialog.lvURLs.Items(0).Selected = True
+                   dialog.bDel.PerformClick()
+                   dialog.bNew.PerformClick()
+                   dialog.OK_Button.PerformClick()
+               End Sub,
+               Sub(f)
+                   Dim newUrl As NewURL = f
+                   newUrl.tbURL.Text = "http://files.example/j5-new.rfcmp"
+                   newUrl.cbEnabled.Checked = True
+                   newUrl.OK_Button.PerformClick()
+               End Sub)
+        main.bRegister.PerformClick()
+
+        Assert.Equal({"Yes|http://files.example/j5-old.rfcmp"}, listed)
+        Assert.Equal("[{""url"":""http://files.example/j5-new.rfcmp"",""enabled"":1,""downloads"":""0""}]", New WebClient().DownloadString(Service("listurls.php") & "&sig=J5CAR"))
+        Assert.Contains("""sig"":""J5CAR"",""url"":""http://getmod.zensalia-racing.example/dl/tester"",""username"":""tester"",""description"":""J5 Car""", New WebClient().DownloadString(Service("listwithver.php")))
+
+        Answer(Sub(f)
+                   Dim dialog As URLs = f
+                   dialog.lvURLs.Items(0).Selected = True
+                   dialog.bDel.PerformClick()
+                   dialog.OK_Button.PerformClick()
+               End Sub)
+        main.bRegister.PerformClick()
+        Assert.DoesNotContain("J5CAR", New WebClient().DownloadString(Service("listwithver.php")))
+        main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DownloadUrlsOfAMultiCmpModOpensTheDialogForEachOfItsComponents()
+        Dim dataPath As String = NewDataPath()
+        Component(dataPath, "Vehicles", "J5M Car", 2, "J5MCAR")
+        Component(dataPath, "Locations", "J5M Track", 1, "J5MTRACK")
+        MultiCmpMod(dataPath, "J5Mod", "J5M Car:2", "J5M Track:1")
+        ResetRegistry(True, dataPath)
+        Dim main As Form1 = StartMain()
+        SelectOnly(main.lvComponents, "J5Mod")
+        Dim sigs As New List(Of String)
+        Dim cancel As Action(Of Form) = Sub(f)
+                                            sigs.Add(CType(f, URLs).sig)
+                                            f.Close()
+                                        End Sub
+        Answer(cancel, cancel)
+        main.bRegister.PerformClick()
+
+        Assert.Equal({"J5MCAR", "J5MTRACK"}, sigs.OrderBy(Function(s) s))
+        Assert.DoesNotContain("J5M", New WebClient().DownloadString(Service("listwithver.php")))
+        main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LogListsDownloadsWithInGameOnlyForTheGamesClient()
+        Register("J8CAR", "J8 Car", "http://files.example/j8car.rfcmp")
+        Download("J8CAR", "ISI nMotor")
+        Download("J8CAR")
+        ResetRegistry(True, NewDataPath())
+        Dim main As Form1 = StartMain()
+        Dim rows As New List(Of String)
+        Answer(Sub(f)
+                   For Each item As ListViewItem In CType(f, Log).lvLog.Items
+                       If item.SubItems(3).Text.Contains("j8car") Then rows.Add(item.SubItems(1).Text & "|" & item.SubItems(2).Text)
+                   Next
+                   f.Close()
+               End Sub)
+        main.bLog.PerformClick()
+
+        Assert.Equal({"127.0.0.1|Yes", "127.0.0.1|No"}, rows)
+        main.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ModsListsTheManifestsModsAndDeletesOne()
+        Dim dataPath As String = NewDataPath()
+        Dim modFile As String = MultiCmpMod(dataPath, "J9Mod")
+        MultiCmpMod(dataPath, "All Tracks & Cars")
+        Dim rfm As String = WriteMft(dataPath, Path.Combine("Installed", "rFm"), "J9Mod.rfm", "rfm")
+        ResetRegistry(True, dataPath)
+        Dim main As Form1 = StartMain()
+        Dim rows As New List(Of String)
+        Answer(Sub(f)
+                   Dim mods As dMods = f
+                   rows.AddRange(mods.lvMods.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(1).Text))
+                   SelectOnly(mods.lvMods, "J9Mod")
+                   mods.bDelMod.PerformClick()
+                   rows.Add(mods.lvMods.Items.Count)
+                   f.Close()
+               End Sub)
+        main.bMods.PerformClick()
+
+        Assert.Equal({"J9Mod|2.0", "0"}, rows)
+        Assert.False(File.Exists(modFile))
+        Assert.False(File.Exists(rfm))
+        main.Close()
+    End Sub
+End Class
