@@ -46,7 +46,7 @@ Module Helpers
 
     Function Component(ByVal dataPath As String, ByVal kind As String, ByVal name As String, ByVal type As Integer, ByVal sig As String) As String
         Return WriteMft(dataPath, Path.Combine("Installed", kind, name, "1.0"), name & ".mft",
-                        "Name=" & name, "Version=1.0", "Type=" & type, "Author=tests", "URL=http://orig.example/" & name, "Signature=" & sig, "MASFile=" & name & ".mas")
+                        "Name=" & name, "Version=1.0", "Type=" & type, "Author=tests", "URL=http://orig.example/" & name, "Signature=" & sig, "MASFile=" & sig & ".mas 0")
     End Function
 
     Function MultiCmpMod(ByVal dataPath As String, ByVal name As String, ByVal ParamArray components As String()) As String
@@ -109,9 +109,17 @@ Module Helpers
     ' Answers the folder dialog (Mono's FolderBrowserDialog) with the given folder.
     Function ChooseFolder(ByVal folder As String) As Action(Of Form)
         Return Sub(f)
-                   Dim tree As TreeView = f.Controls.OfType(Of TreeView).First
-                   tree.GetType.GetProperty("SelectedPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(tree, folder)
-                   CType(f.AcceptButton, Button).PerformClick()
+                   Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                   GetType(FolderBrowserDialog).GetField("selectedPath", flags).SetValue(f.GetType.GetField("owner", flags).GetValue(f), folder)
+                   f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+               End Sub
+    End Function
+
+    ' Closes a message box, noting its text.
+    Function Note(ByVal messages As List(Of String)) As Action(Of Form)
+        Return Sub(f)
+                   messages.Add(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+                   f.Close()
                End Sub
     End Function
 
