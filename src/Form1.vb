@@ -242,7 +242,7 @@ Public Class Form1
                 End If
                 Dim mft As New mftFile(mftItem, "")
                 If filter <> "" Then
-                    If Not mft.name.ToLower.Contains(filter.ToLower) Then Continue For
+                    If mft.name Is Nothing OrElse Not mft.name.ToLower.Contains(filter.ToLower) Then Continue For
                 End If
                 If mft.type = 13 Then
                     Dim lvItem As New ListViewItem(mft.name)
@@ -431,7 +431,7 @@ Public Class Form1
             ElseIf line.ToLower.StartsWith("origurl=") Then
                 origUrlFound = True
                 If line.ToLower.Split("=")(1) <> "<nourl>" Then
-                    out.Append("URL=" & line.Split("=")(1) & vbCrLf)
+                    out.Append("URL=" & line.Substring(line.IndexOf("=") + 1) & vbCrLf)
                 End If
             Else
                 If line <> "" Then out.Append(line & vbCrLf)
@@ -1099,10 +1099,6 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
             Else
                 pkgInfoPath = Environment.GetEnvironmentVariable("UserProfile") & "\Application Data" & "\pkginfo.dat"
             End If
-            If FileIO.FileSystem.FileExists(pkgInfoPath) Then
-                FileIO.FileSystem.MoveFile(pkgInfoPath, pkgInfoPath & ".temp", True)
-            End If
-            FileIO.FileSystem.WriteAllText(pkgInfoPath, cmpInfo.ToString, False, System.Text.Encoding.ASCII)
 
             'Finally launch MAS2 to create the file
             If locs.Count = 0 Or vehs.Count = 0 Then
@@ -1110,6 +1106,10 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
                 Me.Cursor = System.Windows.Forms.Cursors.Arrow
                 Exit Sub
             Else
+                If FileIO.FileSystem.FileExists(pkgInfoPath) Then
+                    FileIO.FileSystem.MoveFile(pkgInfoPath, pkgInfoPath & ".temp", True)
+                End If
+                FileIO.FileSystem.WriteAllText(pkgInfoPath, cmpInfo.ToString, False, System.Text.Encoding.ASCII)
                 Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr", True).SetValue("version", modDialog.version)
 
                 Dim buildModProcess As New Process()

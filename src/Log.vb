@@ -155,21 +155,25 @@ Public Class Log
     End Sub
     Public Sub refreshLog()
         lvLog.Items.Clear()
-        Dim plainTextLog As String = wc.DownloadString("http://modlog.example/json/log.php?user=" & HttpUtility.UrlEncode(Form1.user) & "&pass=" & HttpUtility.UrlEncode(Form1.password))
-        Dim json As New JavaScriptSerializer()
-        Dim log As List(Of logClass) = json.Deserialize(Of List(Of logClass))(plainTextLog)
-        For Each cmp As logClass In log
-            Dim lvi As New ListViewItem
-            lvi.Text = DateTime.Parse(cmp.timestamp).ToLocalTime
-            lvi.SubItems.Add(cmp.ip)
-            If cmp.browser = "ISI nMotor" Then
-                lvi.SubItems.Add("Yes")
-            Else
-                lvi.SubItems.Add("No")
-            End If
-            lvi.SubItems.Add(cmp.url)
-            lvLog.Items.Add(lvi)
-        Next
+        Try
+            Dim plainTextLog As String = wc.DownloadString("http://modlog.example/json/log.php?user=" & HttpUtility.UrlEncode(Form1.user) & "&pass=" & HttpUtility.UrlEncode(Form1.password))
+            Dim json As New JavaScriptSerializer()
+            Dim log As List(Of logClass) = json.Deserialize(Of List(Of logClass))(plainTextLog)
+            For Each cmp As logClass In log
+                Dim lvi As New ListViewItem
+                lvi.Text = DateTime.Parse(cmp.timestamp).ToLocalTime
+                lvi.SubItems.Add(cmp.ip)
+                If cmp.browser = "ISI nMotor" Then
+                    lvi.SubItems.Add("Yes")
+                Else
+                    lvi.SubItems.Add("No")
+                End If
+                lvi.SubItems.Add(cmp.url)
+                lvLog.Items.Add(lvi)
+            Next
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
     End Sub
 
     Private Sub bRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bRefresh.Click

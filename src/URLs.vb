@@ -41,28 +41,28 @@ Public Class vehFile
     Public HDVehicle, Upgrades, Team, Description, Classes As String
     Public Number As Integer
     Public Sub New(vehFileName As String)
-        Dim sr As New System.IO.StreamReader(vehFileName)
-        Dim line As String
-        Do
-            line = sr.ReadLine
-            If Not line Is Nothing AndAlso Not line.Trim().StartsWith("//") Then
-                Select Case True
-                    Case line.ToLower.Trim.Contains("hdvehicle=")
-                        HDVehicle = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
-                    Case line.ToLower.Trim.Contains("upgrades=")
-                        Upgrades = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
-                    Case line.ToLower.Trim.Contains("number=")
-                        Number = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
-                    Case line.ToLower.Trim.Contains("team=")
-                        Team = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
-                    Case line.ToLower.Trim.Contains("description=")
-                        Description = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
-                    Case line.ToLower.Trim.Contains("classes=")
-                        Classes = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
-                End Select
-            End If
-        Loop While Not line Is Nothing
-        sr.Close()
+        Using sr As New System.IO.StreamReader(vehFileName)
+            Dim line As String
+            Do
+                line = sr.ReadLine
+                If Not line Is Nothing AndAlso Not line.Trim().StartsWith("//") Then
+                    Select Case True
+                        Case line.ToLower.Trim.Contains("hdvehicle=")
+                            HDVehicle = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
+                        Case line.ToLower.Trim.Contains("upgrades=")
+                            Upgrades = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
+                        Case line.ToLower.Trim.Contains("number=")
+                            Number = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
+                        Case line.ToLower.Trim.Contains("team=")
+                            Team = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
+                        Case line.ToLower.Trim.Contains("description=")
+                            Description = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
+                        Case line.ToLower.Trim.Contains("classes=")
+                            Classes = line.Split("=")(1).Split("/")(0).Replace(Chr(34), "")
+                    End Select
+                End If
+            Loop While Not line Is Nothing
+        End Using
     End Sub
 End Class
 Public Class URLs

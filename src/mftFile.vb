@@ -68,7 +68,7 @@ Public Class mftFile
                     Exit For ' Don't bother pasring the individual components within a modinfo file
                 ElseIf line.Contains("=") Then
                     Dim variable As String = line.Split("=")(0)
-                    Dim value As String = line.Split("=")(1)
+                    Dim value As String = line.Substring(line.IndexOf("=") + 1)
 
                     Select Case variable.ToLower
                         Case "name"
@@ -105,7 +105,7 @@ Public Class mftFile
                             rfm = value.Trim.Split(" ")(0)
                         Case "masfile"
                             rawMasLines.Add(value)
-                            masFiles.Add(Path.GetDirectoryName(cmpInfoPath) & "\" & value.Split(" ")(0))
+                            If Not cmpInfoPath = "" Then masFiles.Add(Path.GetDirectoryName(cmpInfoPath) & "\" & value.Split(" ")(0))
                         Case "location"
                             location = value
 
@@ -118,7 +118,7 @@ Public Class mftFile
 
                 If line.Contains("=") Then
                     Dim variable As String = line.Split("=")(0)
-                    Dim value As String = line.Split("=")(1)
+                    Dim value As String = line.Substring(line.IndexOf("=") + 1)
 
                     Select Case variable.ToLower
                         Case "name"

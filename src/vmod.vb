@@ -74,8 +74,8 @@ Public Class vmod
         dialog.Filter = "rFactor Mods (*.rfmod)|*.rfmod"
         dialog.FilterIndex = 0
         dialog.FileName = modName
-        dialog.ShowDialog()
-        tbOutFolder.Text = dialog.FileName
+        dialog.RestoreDirectory = True
+        If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then tbOutFolder.Text = dialog.FileName
     End Sub
 
     Private Sub cbMods_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cbMods.SelectedIndexChanged
@@ -129,8 +129,8 @@ Public Class vmod
         dialog.Filter = "rFactor rFm (*.rFm)|*.rFm"
         dialog.FilterIndex = 0
         dialog.FileName = modName
-        dialog.ShowDialog()
-        tbrFmPath.Text = dialog.FileName
+        dialog.RestoreDirectory = True
+        If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then tbrFmPath.Text = dialog.FileName
     End Sub
 
     Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
@@ -138,7 +138,7 @@ Public Class vmod
         dialog.Filter = "Icon (*.dds)|*.dds"
         dialog.FilterIndex = 0
         dialog.FileName = modName
-        dialog.ShowDialog()
-        tbIconPath.Text = dialog.FileName
+        dialog.RestoreDirectory = True
+        If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then tbIconPath.Text = dialog.FileName
     End Sub
 End Class

@@ -16,7 +16,7 @@ Public Class ComponentTests
 
         Assert.Equal({"J3 Car|1.0|Vehicle|Yes|1", "J3 Track|1.0|Location|No|0"}, Listed(main))
         Assert.Contains("URL=" & DownloadAddress & vbCrLf, File.ReadAllText(car))
-        Assert.Contains("OrigURL=http://orig.example/J3 Car" & vbCrLf, File.ReadAllText(car))
+        Assert.Contains("OrigURL=http://orig.example/J3 Car?v=1" & vbCrLf, File.ReadAllText(car))
         main.bRefresh.PerformClick()
         Assert.Equal({"J3 Car|1.0|Vehicle|Yes|1", "J3 Track|1.0|Location|No|0"}, Listed(main))
 
@@ -27,7 +27,7 @@ Public Class ComponentTests
         SelectOnly(main.lvComponents, "J3 Car")
         main.bUnReg.PerformClick()
         Assert.Equal({"J3 Car|1.0|Vehicle|No|0", "J3 Track|1.0|Location|No|0"}, Listed(main))
-        Assert.Contains("URL=http://orig.example/J3 Car" & vbCrLf, File.ReadAllText(car))
+        Assert.Contains("URL=http://orig.example/J3 Car?v=1" & vbCrLf, File.ReadAllText(car))
         Assert.DoesNotContain("OrigURL", File.ReadAllText(car))
         main.Close()
     End Sub
@@ -84,10 +84,11 @@ Public Class ComponentTests
 
     <Fact>
     Public Sub ManifestParsingStopsAtTheComponentsOfAModButReadsAllOfAnOldLayout()
-        Dim modFile As New mftFile("", "[Mod]" & vbCrLf & "Name=Mod" & vbCrLf & "Type=13" & vbCrLf & "RFM=mod.rfm 0" & vbCrLf & "[Component]" & vbCrLf & "Name=Car")
+        Dim modFile As New mftFile("", "[Mod]" & vbCrLf & "Name=Mod" & vbCrLf & "Type=13" & vbCrLf & "RFM=mod.rfm 0" & vbCrLf & "MASFile=mod.mas 0" & vbCrLf & "[Component]" & vbCrLf & "Name=Car")
         Assert.Equal("Mod", modFile.name)
         Assert.Equal(13, modFile.type)
         Assert.Equal("mod.rfm", modFile.rfm)
+        Assert.Equal("mod.mas 0", modFile.rawMasLines(1))
 
         Dim oldFile As New mftFile("", "Name=Car" & vbCrLf & "Type=2" & vbCrLf & "[Component]" & vbCrLf & "Version=1.5" & vbCrLf & "MASFile=car.mas 1")
         Assert.Equal("Car", oldFile.name)

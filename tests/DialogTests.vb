@@ -82,6 +82,17 @@ Public Class DialogTests
         main.bLog.PerformClick()
 
         Assert.Equal({"127.0.0.1|Yes", "127.0.0.1|No"}, rows)
+
+        ' A reply that isn't the log (here a refused login) is reported, and the dialog still opens.
+        main.password = "wrong"
+        Dim messages As New List(Of String)
+        Answer(Note(messages), Sub(f)
+                                   rows.Add(CType(f, Log).lvLog.Items.Count)
+                                   f.Close()
+                               End Sub)
+        main.bLog.PerformClick()
+        Assert.Equal(1, messages.Count)
+        Assert.Equal("0", rows.Last)
         main.Close()
     End Sub
 

@@ -46,7 +46,7 @@ Module Helpers
 
     Function Component(ByVal dataPath As String, ByVal kind As String, ByVal name As String, ByVal type As Integer, ByVal sig As String) As String
         Return WriteMft(dataPath, Path.Combine("Installed", kind, name, "1.0"), name & ".mft",
-                        "Name=" & name, "Version=1.0", "Type=" & type, "Author=tests", "URL=http://orig.example/" & name, "Signature=" & sig, "MASFile=" & sig & ".mas 0")
+                        "Name=" & name, "Version=1.0", "Type=" & type, "Author=tests", "URL=http://orig.example/" & name & "?v=1", "Signature=" & sig, "MASFile=" & sig & ".mas 0")
     End Function
 
     Function MultiCmpMod(ByVal dataPath As String, ByVal name As String, ByVal ParamArray components As String()) As String

@@ -85,8 +85,11 @@ Public Class PackageTests
                        dialog.cbMods.SelectedItem = other
                        versions.Add(other & " " & dialog.tbVersion.Text)
                    Next
+                   ' Cancelled browses keep the rFm and icon paths that OK copies.
+                   dialog.Button1.PerformClick()
+                   dialog.Button2.PerformClick()
                    dialog.OK_Button.PerformClick()
-               End Sub)
+               End Sub, CloseIt, CloseIt)
 
         Assert.Throws(Of ComponentModel.Win32Exception)(Sub() main.buildvMod())
         Assert.Equal({"j12mod Tester " & today & "4", "j12same " & today & "1", "j12old " & today, "j12none " & today, "j12mod " & today & "4"}, versions)
@@ -99,9 +102,11 @@ Public Class PackageTests
 
         SelectOnly(main.lvComponents, "J12 Car")
         Dim messages As New List(Of String)
+        File.WriteAllText(Path.Combine(roaming, "pkginfo.dat"), "own")
         Answer(Sub(f) CType(f, vmod).OK_Button.PerformClick(), Note(messages))
         main.buildvMod()
         Assert.Equal({"You need to select at least one Vehicle and one Location component."}, messages)
+        Assert.Equal("own", File.ReadAllText(Path.Combine(roaming, "pkginfo.dat")))
         main.Close()
     End Sub
 End Class
