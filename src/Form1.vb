@@ -43,7 +43,7 @@ Public Class Form1
     End Sub
 
     Public Shared Sub SetDoubleBuffered(ByVal control As Control)
-        Dim prop = GetType(Control).InvokeMember("DoubleBuffered", System.Reflection.BindingFlags.SetProperty Or
+        GetType(Control).InvokeMember("DoubleBuffered", System.Reflection.BindingFlags.SetProperty Or
         System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic,
         Nothing, control, New Object() {True})
     End Sub
@@ -500,7 +500,6 @@ Public Class Form1
     End Sub
 
     Private Sub registerBySig()
-        Dim wc As New WebClient
         For Each lvI As ListViewItem In lvComponents.SelectedItems
 
             Dim url As New URLs()
@@ -524,7 +523,6 @@ Public Class Form1
     End Sub
 
     Private Sub register()
-        Dim wc As New WebClient
         For Each lvI As ListViewItem In lvComponents.SelectedItems
 
             Dim mftFile As New mftFile(lvI.Tag, "")
@@ -832,7 +830,7 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
             ProcessTargetWindow = TreeWalker.RawViewWalker.GetNextSibling(ProcessTargetWindow)
         End While
 
-        Return (ProcessTargetWindow)
+        Return ProcessTargetWindow
     End Function
 
     Sub New()
@@ -916,7 +914,6 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
     Public Sub buildvMod()
         If FileIO.FileSystem.FileExists(Environment.CurrentDirectory & "\ModMgr.exe") Then
 
-            Dim modName As String = ""
             Dim version As String = ""
             Dim auth As String = ""
             Dim modFilePath As String = ""
@@ -929,7 +926,6 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
 
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             version = modDialog.version
-            modName = modDialog.modName
             auth = modDialog.auth
             url = modDialog.url
             modFilePath = Path.Combine(Path.GetDirectoryName(modDialog.path), Path.GetFileNameWithoutExtension(modDialog.path) & "_v" & version & ".rfmod")

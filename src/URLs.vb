@@ -68,7 +68,6 @@ End Class
 Public Class URLs
     Public cmpName As String = ""
     Public sig, version, type, json, user, pass, desc, cat As String
-    Dim lvwColumnSorter As ListViewColumnSorter
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim URLs As New List(Of urlClass)

@@ -12,16 +12,12 @@ Public Class gdbFile
                 Select Case var.ToLower
                     Case "trackname"
                         TrackName = value
-                        Exit Select
                     Case "eventname"
                         EventName = value
-                        Exit Select
                     Case "grandprixname"
                         GrandPrixName = value
-                        Exit Select
                     Case "venuename"
                         VenueName = value
-                        Exit Select
                 End Select
             End If
         Next

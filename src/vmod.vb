@@ -54,7 +54,6 @@ Public Class vmod
     End Sub
 
     Private Sub vmod_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
-        Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr")
         Dim names() As String
         ' The Mods key must already exist, or GetSubKeyNames is called on Nothing.
         names = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods").GetSubKeyNames
