@@ -26,9 +26,9 @@ Public Class Form1
         If Settings.DialogResult = Windows.Forms.DialogResult.Cancel Then Exit Sub
         'Save registry values for each datapath
         Dim regKey As RegistryKey
-        Dim regNode As String
-        For Each regNode In Registry.CurrentUser.OpenSubKey(modmgrBaseRegKey & "\Working Dir").GetValueNames
-            Registry.CurrentUser.OpenSubKey(modmgrBaseRegKey & "\Working Dir", True).DeleteValue(regNode)
+        Dim valueName As String
+        For Each valueName In Registry.CurrentUser.OpenSubKey(modmgrBaseRegKey & "\Working Dir").GetValueNames
+            Registry.CurrentUser.OpenSubKey(modmgrBaseRegKey & "\Working Dir", True).DeleteValue(valueName)
         Next
 
         Dim cnt As Integer = 2
@@ -55,13 +55,13 @@ Public Class Form1
             Dim coreVersion As String = Regex.Split(FileIO.FileSystem.ReadAllText("..\Core\version.txt"), vbCrLf)(0)
             If coreVersion.Split(".")(1) > 859 Then
                 dataPath = Path.GetFullPath(FileIO.FileSystem.ReadAllText("..\Core\data.path"))
-                For Each workingpath As String In Registry.CurrentUser.OpenSubKey("Software\Image Space Incorporated\rFactor2 Mod Manager").GetSubKeyNames
-                    If workingpath = "Packages Dir" Or workingpath = "Settings" Or workingpath = "Working Dir" Then
+                For Each installKeyName As String In Registry.CurrentUser.OpenSubKey("Software\Image Space Incorporated\rFactor2 Mod Manager").GetSubKeyNames
+                    If installKeyName = "Packages Dir" Or installKeyName = "Settings" Or installKeyName = "Working Dir" Then
                         Continue For
                     Else
                         Try
-                            If Registry.CurrentUser.OpenSubKey("Software\Image Space Incorporated\rFactor2 Mod Manager\" & workingpath).GetValue("InstallPath").ToString.ToLower.Contains(Path.GetFullPath(Environment.CurrentDirectory).ToLower) Then
-                                modmgrBaseRegKey = "Software\Image Space Incorporated\rFactor2 Mod Manager\" & workingpath
+                            If Registry.CurrentUser.OpenSubKey("Software\Image Space Incorporated\rFactor2 Mod Manager\" & installKeyName).GetValue("InstallPath").ToString.ToLower.Contains(Path.GetFullPath(Environment.CurrentDirectory).ToLower) Then
+                                modmgrBaseRegKey = "Software\Image Space Incorporated\rFactor2 Mod Manager\" & installKeyName
                             End If
                         Catch ex As Exception
 
@@ -205,8 +205,8 @@ Public Class Form1
             End If
             Exit Sub
         End If
-        For Each regNode As String In FileIO.FileSystem.GetFiles(instPath & "\Installed", FileIO.SearchOption.SearchAllSubDirectories, "*.mft")
-            Dim mft As New mftFile(regNode, "")
+        For Each mftPath As String In FileIO.FileSystem.GetFiles(instPath & "\Installed", FileIO.SearchOption.SearchAllSubDirectories, "*.mft")
+            Dim mft As New mftFile(mftPath, "")
 
             If mft.name Is Nothing Then Continue For
             If mft.version Is Nothing Then Continue For
@@ -220,15 +220,15 @@ Public Class Form1
             If cmpType <> "Vehicle" And cmpType <> "Sounds" And cmpType <> "Location" Then Continue For
 
             Dim lvItem As New ListViewItem(mft.name)
-            lvItem.Tag = regNode
+            lvItem.Tag = mftPath
             lvItem.SubItems.Add(mft.version)
             lvItem.SubItems.Add(mft.TypeTypes(mft.type))
             If IsRegistered(mft.signature, rfcmps) = True Then
                 lvItem.SubItems.Add("Yes")
-                fixURL(regNode)
+                fixURL(mftPath)
             Else
                 lvItem.SubItems.Add("No")
-                unfixURL(regNode)
+                unfixURL(mftPath)
             End If
             lvItem.SubItems.Add(getDownloadCount(mft.signature, rfcmps))
 
@@ -294,17 +294,17 @@ Public Class Form1
         Dim js As New JavaScriptSerializer()
         Dim rfcmps As List(Of cmpClass) = js.Deserialize(Of List(Of cmpClass))(rfcmpjson)
 
-        For Each cmpClass As cmpClass In rfcmps
-            If cmpClass.description.ToLower.Contains(filter.ToLower) Then
+        For Each cmp As cmpClass In rfcmps
+            If cmp.description.ToLower.Contains(filter.ToLower) Then
 
 
                 Dim lvItem As New ListViewItem
-                lvItem.Tag = cmpClass.sig
-                lvItem.Text = cmpClass.description
-                lvItem.SubItems.Add(cmpClass.version)
-                lvItem.SubItems.Add(cmpClass.category)
+                lvItem.Tag = cmp.sig
+                lvItem.Text = cmp.description
+                lvItem.SubItems.Add(cmp.version)
+                lvItem.SubItems.Add(cmp.category)
                 lvItem.SubItems.Add("Yes")
-                lvItem.SubItems.Add(cmpClass.downloads)
+                lvItem.SubItems.Add(cmp.downloads)
 
                 lvComponents.Items.Add(lvItem)
             End If
@@ -722,15 +722,15 @@ Public Class Form1
         End If
 
         'Find cmpinfo.dat path
-        Dim pkgInfoPath As String = ""
+        Dim cmpInfoDatPath As String = ""
         If FileIO.FileSystem.DirectoryExists(Environment.GetEnvironmentVariable("UserProfile") & "\AppData\Roaming") Then
-            pkgInfoPath = Environment.GetEnvironmentVariable("UserProfile") & "\AppData\Roaming" & "\cmpinfo.dat"
+            cmpInfoDatPath = Environment.GetEnvironmentVariable("UserProfile") & "\AppData\Roaming" & "\cmpinfo.dat"
         Else
-            pkgInfoPath = Environment.GetEnvironmentVariable("UserProfile") & "\Application Data" & "\cmpinfo.dat"
+            cmpInfoDatPath = Environment.GetEnvironmentVariable("UserProfile") & "\Application Data" & "\cmpinfo.dat"
         End If
 
-        If FileIO.FileSystem.FileExists(pkgInfoPath) Then
-            FileIO.FileSystem.MoveFile(pkgInfoPath, pkgInfoPath & ".temp", True)
+        If FileIO.FileSystem.FileExists(cmpInfoDatPath) Then
+            FileIO.FileSystem.MoveFile(cmpInfoDatPath, cmpInfoDatPath & ".temp", True)
         End If
 
         'save mas folder to cmpinfo.dat
@@ -767,8 +767,8 @@ Public Class Form1
         cmpInfoText.AppendLine("")
         cmpInfoText.AppendLine("CurComponent=0")
 
-        'Save pkgInfo to folder.
-        FileIO.FileSystem.WriteAllText(pkgInfoPath, cmpInfoText.ToString, False, System.Text.Encoding.ASCII)
+        'Save cmpinfo.dat to folder.
+        FileIO.FileSystem.WriteAllText(cmpInfoDatPath, cmpInfoText.ToString, False, System.Text.Encoding.ASCII)
 
         'Launch MAS2 to create the file
         Dim repackageCmpProcess As New Process()
@@ -780,14 +780,14 @@ Public Class Form1
         Loop
         mas2Window = GetAutomationElementFromProcessId(repackageCmpProcess.Id)
 
-        Dim pressAutomation1 As New Thread(AddressOf clickButton)
-        pressAutomation1.Start("Create the package file.")
+        Dim pressCreate As New Thread(AddressOf clickButton)
+        pressCreate.Start("Create the package file.")
         While mas2Window.FindFirst(TreeScope.Descendants, New PropertyCondition(AutomationElement.NameProperty, "Create Single Cmp Package")) Is Nothing
             System.Threading.Thread.Sleep(100)
         End While
 
-        Dim pressAutomation3 As New Thread(AddressOf clickButton)
-        pressAutomation3.Start("Create Single Cmp Package")
+        Dim pressSingleCmp As New Thread(AddressOf clickButton)
+        pressSingleCmp.Start("Create Single Cmp Package")
 
         While mas2Window.FindFirst(TreeScope.Descendants, New PropertyCondition(AutomationElement.NameProperty, "Package")) Is Nothing
             System.Threading.Thread.Sleep(100)
@@ -800,10 +800,10 @@ Public Class Form1
 
         repackageCmpProcess.Kill()
         'Restore original cmpinfo.dat
-        If FileIO.FileSystem.FileExists(pkgInfoPath & ".temp") Then
-            FileIO.FileSystem.MoveFile(pkgInfoPath & ".temp", pkgInfoPath, True)
+        If FileIO.FileSystem.FileExists(cmpInfoDatPath & ".temp") Then
+            FileIO.FileSystem.MoveFile(cmpInfoDatPath & ".temp", cmpInfoDatPath, True)
         Else
-            FileIO.FileSystem.DeleteFile(pkgInfoPath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently, FileIO.UICancelOption.DoNothing)
+            FileIO.FileSystem.DeleteFile(cmpInfoDatPath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently, FileIO.UICancelOption.DoNothing)
         End If
 
     End Sub
@@ -867,12 +867,12 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
     Public Function extractFile(ByVal fileName As String, ByVal installedPath As String, ByVal outputPath As String) As String
         FileIO.FileSystem.CreateDirectory(outputPath)
         For Each masFile As String In FileIO.FileSystem.GetFiles(installedPath, FileIO.SearchOption.SearchTopLevelOnly, "*.mas")
-            Dim vehProcess As New Process
-            vehProcess.StartInfo.FileName = Environment.CurrentDirectory & "\ModMgr.exe"
-            vehProcess.StartInfo.Arguments = "-q -x""" & masFile & """ -o""" & outputPath & """ """ & fileName & """"
-            vehProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-            vehProcess.Start()
-            vehProcess.WaitForExit()
+            Dim modMgrProcess As New Process
+            modMgrProcess.StartInfo.FileName = Environment.CurrentDirectory & "\ModMgr.exe"
+            modMgrProcess.StartInfo.Arguments = "-q -x""" & masFile & """ -o""" & outputPath & """ """ & fileName & """"
+            modMgrProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+            modMgrProcess.Start()
+            modMgrProcess.WaitForExit()
             If FileIO.FileSystem.FileExists(outputPath & "\" & fileName) Then Exit For
         Next
         If Not FileIO.FileSystem.FileExists(outputPath & "\" & fileName) Then
@@ -884,12 +884,12 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
     Public Function extractFiles(ByVal fileName As String, ByVal installedPath As String, ByVal outputPath As String) As Integer
         FileIO.FileSystem.CreateDirectory(outputPath)
         For Each masFile As String In FileIO.FileSystem.GetFiles(installedPath, FileIO.SearchOption.SearchTopLevelOnly, "*.mas")
-            Dim vehProcess As New Process
-            vehProcess.StartInfo.FileName = Environment.CurrentDirectory & "\ModMgr.exe"
-            vehProcess.StartInfo.Arguments = "-q -x""" & masFile & """ -o""" & outputPath & """ """ & fileName & """"
-            vehProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-            vehProcess.Start()
-            vehProcess.WaitForExit()
+            Dim modMgrProcess As New Process
+            modMgrProcess.StartInfo.FileName = Environment.CurrentDirectory & "\ModMgr.exe"
+            modMgrProcess.StartInfo.Arguments = "-q -x""" & masFile & """ -o""" & outputPath & """ """ & fileName & """"
+            modMgrProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+            modMgrProcess.Start()
+            modMgrProcess.WaitForExit()
         Next
 
         Return FileIO.FileSystem.GetFiles(outputPath).Count
@@ -948,30 +948,30 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
 
             Dim locs As New List(Of String), vehs As New List(Of String), snds As New List(Of String)
 
-            Dim cmpInfo As New StringBuilder
+            Dim pkgInfoText As New StringBuilder
 
-            cmpInfo.AppendLine("[Package]")
+            pkgInfoText.AppendLine("[Package]")
 
-            cmpInfo.AppendLine("Name=" & modDialog.modName)
-            cmpInfo.AppendLine("Type=0")
-            cmpInfo.AppendLine("Version=" & modDialog.version)
-            cmpInfo.AppendLine("BaseVersion=")
-            cmpInfo.AppendLine("MinVersion=")
+            pkgInfoText.AppendLine("Name=" & modDialog.modName)
+            pkgInfoText.AppendLine("Type=0")
+            pkgInfoText.AppendLine("Version=" & modDialog.version)
+            pkgInfoText.AppendLine("BaseVersion=")
+            pkgInfoText.AppendLine("MinVersion=")
 
-            cmpInfo.AppendLine("Author=" & auth)
-            cmpInfo.AppendLine("Date=" & DateTime.Now.ToFileTimeUtc)
-            cmpInfo.AppendLine("ID=")
-            cmpInfo.AppendLine("URL=" & url)
-            cmpInfo.AppendLine("Desc=" & desc.Replace(vbNewLine, Chr(15)) & Chr(15))
-            cmpInfo.AppendLine("Category=0")
-            cmpInfo.AppendLine("Origin=0")
-            cmpInfo.AppendLine("Flags=0")
-            cmpInfo.AppendLine("CurLocation=0")
-            cmpInfo.AppendLine("NumLocations=1")
-            cmpInfo.AppendLine("Location=" & modFilePath)
-            cmpInfo.AppendLine("CurRFM=0")
-            cmpInfo.AppendLine("NumRFM=1")
-            cmpInfo.AppendLine("RFM=" & rfmMasPath)
+            pkgInfoText.AppendLine("Author=" & auth)
+            pkgInfoText.AppendLine("Date=" & DateTime.Now.ToFileTimeUtc)
+            pkgInfoText.AppendLine("ID=")
+            pkgInfoText.AppendLine("URL=" & url)
+            pkgInfoText.AppendLine("Desc=" & desc.Replace(vbNewLine, Chr(15)) & Chr(15))
+            pkgInfoText.AppendLine("Category=0")
+            pkgInfoText.AppendLine("Origin=0")
+            pkgInfoText.AppendLine("Flags=0")
+            pkgInfoText.AppendLine("CurLocation=0")
+            pkgInfoText.AppendLine("NumLocations=1")
+            pkgInfoText.AppendLine("Location=" & modFilePath)
+            pkgInfoText.AppendLine("CurRFM=0")
+            pkgInfoText.AppendLine("NumRFM=1")
+            pkgInfoText.AppendLine("RFM=" & rfmMasPath)
 
             For Each lvi As ListViewItem In lvComponents.SelectedItems
                 Dim mftFile As New mftFile(lvi.Tag, "")
@@ -1068,26 +1068,26 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
                 End Select
 
             Next
-            cmpInfo.AppendLine("NumTrackFiles=" & locs.Count)
+            pkgInfoText.AppendLine("NumTrackFiles=" & locs.Count)
             For Each loc As String In locs
-                cmpInfo.AppendLine(loc)
+                pkgInfoText.AppendLine(loc)
             Next
 
-            cmpInfo.AppendLine("NumVehicleFiles=" & vehs.Count)
+            pkgInfoText.AppendLine("NumVehicleFiles=" & vehs.Count)
             For Each veh In vehs
-                cmpInfo.AppendLine(veh)
+                pkgInfoText.AppendLine(veh)
             Next
 
-            cmpInfo.AppendLine("NumOtherFiles=" & snds.Count)
+            pkgInfoText.AppendLine("NumOtherFiles=" & snds.Count)
             For Each snd In snds
-                cmpInfo.AppendLine(snd)
+                pkgInfoText.AppendLine(snd)
             Next
 
-            cmpInfo.AppendLine("rFmFile=")
-            cmpInfo.AppendLine("IconFile=")
-            cmpInfo.AppendLine("SmallIconFile=")
-            cmpInfo.AppendLine("")
-            cmpInfo.AppendLine("CurPackage=0")
+            pkgInfoText.AppendLine("rFmFile=")
+            pkgInfoText.AppendLine("IconFile=")
+            pkgInfoText.AppendLine("SmallIconFile=")
+            pkgInfoText.AppendLine("")
+            pkgInfoText.AppendLine("CurPackage=0")
             'Save pkgInfo to folder.
             Dim pkgInfoPath As String = ""
             If FileIO.FileSystem.DirectoryExists(Environment.GetEnvironmentVariable("UserProfile") & "\AppData\Roaming") Then
@@ -1105,7 +1105,7 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
                 If FileIO.FileSystem.FileExists(pkgInfoPath) Then
                     FileIO.FileSystem.MoveFile(pkgInfoPath, pkgInfoPath & ".temp", True)
                 End If
-                FileIO.FileSystem.WriteAllText(pkgInfoPath, cmpInfo.ToString, False, System.Text.Encoding.ASCII)
+                FileIO.FileSystem.WriteAllText(pkgInfoPath, pkgInfoText.ToString, False, System.Text.Encoding.ASCII)
                 Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr", True).SetValue("version", modDialog.version)
 
                 Dim buildModProcess As New Process()
@@ -1118,14 +1118,14 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
                 mas2Window = GetAutomationElementFromProcessId(buildModProcess.Id)
 
 
-                Dim pressAutomation0 As New Thread(AddressOf clickButton)
-                pressAutomation0.Start("Create the package file.")
+                Dim pressCreate As New Thread(AddressOf clickButton)
+                pressCreate.Start("Create the package file.")
                 While mas2Window.FindFirst(TreeScope.Descendants, New PropertyCondition(AutomationElement.NameProperty, "Edit Existing Mod Package")) Is Nothing
                     System.Threading.Thread.Sleep(100)
                 End While
 
-                Dim pressAutomation2 As New Thread(AddressOf clickButton)
-                pressAutomation2.Start("Edit Existing Mod Package")
+                Dim pressEditMod As New Thread(AddressOf clickButton)
+                pressEditMod.Start("Edit Existing Mod Package")
 
                 While mas2Window.FindFirst(TreeScope.Descendants, New PropertyCondition(AutomationElement.NameProperty, "Package")) Is Nothing
                     System.Threading.Thread.Sleep(100)
@@ -1159,17 +1159,17 @@ New PropertyCondition(AutomationElement.NameProperty, buttonName)).GetCurrentPat
         End If
 
         'Launch MAS2
-        Dim machineProcess As New Process
-        machineProcess.StartInfo.FileName = """" & cbWorkingPath.Text & "\Support\Tools\MAS2.exe"""
-        machineProcess.StartInfo.WorkingDirectory = cbWorkingPath.Text
-        machineProcess.Start()
-        Do While machineProcess.MainWindowHandle = IntPtr.Zero
+        Dim packagerProcess As New Process
+        packagerProcess.StartInfo.FileName = """" & cbWorkingPath.Text & "\Support\Tools\MAS2.exe"""
+        packagerProcess.StartInfo.WorkingDirectory = cbWorkingPath.Text
+        packagerProcess.Start()
+        Do While packagerProcess.MainWindowHandle = IntPtr.Zero
             System.Threading.Thread.Sleep(10)
         Loop
-        mas2Window = GetAutomationElementFromProcessId(machineProcess.Id)
+        mas2Window = GetAutomationElementFromProcessId(packagerProcess.Id)
 
-        Dim pressAutomation1 As New Thread(AddressOf clickButton)
-        pressAutomation1.Start("Create the package file.")
+        Dim pressCreate As New Thread(AddressOf clickButton)
+        pressCreate.Start("Create the package file.")
         While mas2Window.FindFirst(TreeScope.Descendants, New PropertyCondition(AutomationElement.NameProperty, "Create Single Cmp Package")) Is Nothing
             System.Threading.Thread.Sleep(100)
         End While
