@@ -751,7 +751,7 @@ Public Class Form1
         cmpInfoText.AppendLine("ID=")
         cmpInfoText.AppendLine("URL=" & defGetmodUrl)
         cmpInfoText.AppendLine("Desc=" & cmpInfo.desc)
-        cmpInfoText.AppendLine("Category=" & cmpInfo.catagory)
+        cmpInfoText.AppendLine("Category=" & cmpInfo.category)
         cmpInfoText.AppendLine("Origin=" & cmpInfo.origin)
         cmpInfoText.AppendLine("Flags=0")
         cmpInfoText.AppendLine("CurLocation=0")

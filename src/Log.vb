@@ -157,18 +157,18 @@ Public Class Log
         lvLog.Items.Clear()
         Try
             Dim plainTextLog As String = wc.DownloadString("http://modlog.example/json/log.php?user=" & HttpUtility.UrlEncode(Form1.user) & "&pass=" & HttpUtility.UrlEncode(Form1.password))
-            Dim json As New JavaScriptSerializer()
-            Dim log As List(Of logClass) = json.Deserialize(Of List(Of logClass))(plainTextLog)
-            For Each cmp As logClass In log
+            Dim js As New JavaScriptSerializer()
+            Dim entries As List(Of logClass) = js.Deserialize(Of List(Of logClass))(plainTextLog)
+            For Each entry As logClass In entries
                 Dim lvi As New ListViewItem
-                lvi.Text = DateTime.Parse(cmp.timestamp).ToLocalTime
-                lvi.SubItems.Add(cmp.ip)
-                If cmp.browser = "ISI nMotor" Then
+                lvi.Text = DateTime.Parse(entry.timestamp).ToLocalTime
+                lvi.SubItems.Add(entry.ip)
+                If entry.browser = "ISI nMotor" Then
                     lvi.SubItems.Add("Yes")
                 Else
                     lvi.SubItems.Add("No")
                 End If
-                lvi.SubItems.Add(cmp.url)
+                lvi.SubItems.Add(entry.url)
                 lvLog.Items.Add(lvi)
             Next
         Catch ex As Exception

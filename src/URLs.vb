@@ -70,22 +70,22 @@ Public Class URLs
     Public sig, version, type, json, user, pass, desc, cat As String
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        Dim URLs As New List(Of urlClass)
-        For Each line As ListViewItem In lvURLs.Items
+        Dim urlList As New List(Of urlClass)
+        For Each item As ListViewItem In lvURLs.Items
             Dim srvData As New urlClass
-            srvData.url = line.SubItems(1).Text
-            If line.Text = "Yes" Then
+            srvData.url = item.SubItems(1).Text
+            If item.Text = "Yes" Then
                 srvData.enabled = 1
             Else
                 srvData.enabled = 0
             End If
-            srvData.downloads = line.SubItems(2).Text
-            URLs.Add(srvData)
+            srvData.downloads = item.SubItems(2).Text
+            urlList.Add(srvData)
         Next
         Dim j As New JavaScriptSerializer
-        json = j.Serialize(URLs)
+        json = j.Serialize(urlList)
         Dim client As New System.Net.WebClient
-        If URLs.Count > 0 Then
+        If urlList.Count > 0 Then
 
             client.UploadString("http://mods.example/json/updatereg.php?user=" & HttpUtility.UrlEncode(user) & "&pass=" & HttpUtility.UrlEncode(pass) & "&sig=" & sig & "&desc=" & HttpUtility.UrlEncode(desc) & "&cat=" & HttpUtility.UrlEncode(cat) & "&version=" & version, "POST", json)
         Else
@@ -112,9 +112,9 @@ Public Class URLs
         Dim client As New System.Net.WebClient
         json = client.DownloadString("http://mods.example/json/listurls.php?user=" & HttpUtility.UrlEncode(Form1.user) & "&pass=" & HttpUtility.UrlEncode(Form1.password) & "&sig=" & sig)
         Dim j As New JavaScriptSerializer
-        Dim URLs As List(Of urlClass) = j.Deserialize(Of List(Of urlClass))(json)
+        Dim urlList As List(Of urlClass) = j.Deserialize(Of List(Of urlClass))(json)
         tbSig.Text = sig
-        For Each url As urlClass In URLs
+        For Each url As urlClass In urlList
             Dim newLine As New ListViewItem
             If url.enabled = 1 Then
                 newLine.Text = "Yes"
@@ -188,11 +188,11 @@ Public Class URLs
         If lvURLs.SelectedItems.Count > 0 Then
             If e.Button = Windows.Forms.MouseButtons.Right Then
                 If FileIO.FileSystem.FileExists("GetModTest.exe") Then
-                    Dim Proc As New Process
-                    Proc.StartInfo.FileName = "GetModTest.exe"
-                    Proc.StartInfo.Arguments = "URL:" & lvURLs.SelectedItems(0).SubItems(1).Text & " FILE:" & Chr(34) & Me.Text.Split(":")(0).Trim & ".rfcmp" & Chr(34)
-                    Proc.Start()
-                    Proc.WaitForExit()
+                    Dim runTest As New Process
+                    runTest.StartInfo.FileName = "GetModTest.exe"
+                    runTest.StartInfo.Arguments = "URL:" & lvURLs.SelectedItems(0).SubItems(1).Text & " FILE:" & Chr(34) & Me.Text.Split(":")(0).Trim & ".rfcmp" & Chr(34)
+                    runTest.Start()
+                    runTest.WaitForExit()
                 End If
             End If
         End If

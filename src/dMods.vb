@@ -18,17 +18,17 @@ Public Class dMods
 
         ' datapath must be set before showing the form; Load searches Manifests and all its
         ' subfolders.
-        For Each _file As String In FileIO.FileSystem.GetFiles(Path.Combine(datapath, "Manifests"), FileIO.SearchOption.SearchAllSubDirectories, "*.mft")
-            Dim modfile As New mftFile(_file, "")
-            Dim modText As New ListViewItem(modfile.name)
+        For Each mftPath As String In FileIO.FileSystem.GetFiles(Path.Combine(datapath, "Manifests"), FileIO.SearchOption.SearchAllSubDirectories, "*.mft")
+            Dim modfile As New mftFile(mftPath, "")
+            Dim modItem As New ListViewItem(modfile.name)
 
             If modfile.name = "All Tracks & Cars" Then Continue For
 
             ' Path and package name are joined by a bar and split on it when deleting, so neither
             ' may contain one.
-            modText.Tag = _file & "|" & modfile.rfm
-            modText.SubItems.Add(modfile.version)
-            lvMods.Items.Add(modText)
+            modItem.Tag = mftPath & "|" & modfile.rfm
+            modItem.SubItems.Add(modfile.version)
+            lvMods.Items.Add(modItem)
         Next
 
     End Sub

@@ -6,7 +6,7 @@ Public Class mftFile
     Public type As Integer = -1
     Public author As String
     Public origin As Integer = -1
-    Public catagory As Integer = -1
+    Public category As Integer = -1
     Public minversion As Integer = -1
     Public id, url, origurl, desc, cmpDate, flags As String
     Public refCount As Integer
@@ -82,7 +82,7 @@ Public Class mftFile
                         Case "origin"
                             origin = CInt(value)
                         Case "category"
-                            catagory = CInt(value)
+                            category = CInt(value)
                         Case "id"
                             id = value
                         Case "url"
@@ -132,7 +132,7 @@ Public Class mftFile
                         Case "origin"
                             origin = CInt(value)
                         Case "category"
-                            catagory = CInt(value)
+                            category = CInt(value)
                         Case "id"
                             id = value
                         Case "url"

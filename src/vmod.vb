@@ -32,15 +32,15 @@ Public Class vmod
         FileIO.FileSystem.CopyFile(tbIconPath.Text, System.IO.Path.Combine(workingDir, cbMods.Text & "SMICON.DDS"), True)
         FileIO.FileSystem.CopyFile(tbIconPath.Text, System.IO.Path.Combine(workingDir, cbMods.Text & "ICON.DDS"), True)
         FileIO.FileSystem.CopyFile(tbrFmPath.Text, System.IO.Path.Combine(workingDir, "DEFAULT.RFM"), True)
-        Dim RunIt As New System.Diagnostics.Process
+        Dim modMgrProcess As New System.Diagnostics.Process
         ' The tool is found relative to the current directory, not the application folder.
-        RunIt.StartInfo.FileName = System.Environment.CurrentDirectory & "\ModMgr.exe"
-        RunIt.StartInfo.Arguments = "-m""" & System.IO.Path.Combine(System.IO.Path.GetTempPath, "getmodmgr\" & modName & ".mas") & """ """ & System.IO.Path.Combine(System.IO.Path.GetTempPath, "getmodmgr\*.*") & """"
-        RunIt.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-        RunIt.Start()
+        modMgrProcess.StartInfo.FileName = System.Environment.CurrentDirectory & "\ModMgr.exe"
+        modMgrProcess.StartInfo.Arguments = "-m""" & System.IO.Path.Combine(System.IO.Path.GetTempPath, "getmodmgr\" & modName & ".mas") & """ """ & System.IO.Path.Combine(System.IO.Path.GetTempPath, "getmodmgr\*.*") & """"
+        modMgrProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+        modMgrProcess.Start()
         ' Waits for the tool so the .mas file exists before rfmMasPath is handed back to the
         ' caller.
-        RunIt.WaitForExit()
+        modMgrProcess.WaitForExit()
         ' This must stay the same path as the -m argument above.
         rfmMasPath = System.IO.Path.Combine(System.IO.Path.GetTempPath, "getmodmgr\" & modName & ".mas")
         rfmPath = tbrFmPath.Text
