@@ -29,14 +29,14 @@ Partial Class Form1
         Me.chRegistered = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.chDownloads = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.bRefresh = New System.Windows.Forms.Button()
-        Me.bCopyURL = New System.Windows.Forms.Button()
+        Me.bTestURL = New System.Windows.Forms.Button()
         Me.bSettings = New System.Windows.Forms.Button()
         Me.bRegister = New System.Windows.Forms.Button()
         Me.bExport = New System.Windows.Forms.Button()
         Me.cbWorkingPath = New System.Windows.Forms.ComboBox()
         Me.bBrowse = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.bRemovePath = New System.Windows.Forms.Button()
         Me.tbSearch = New System.Windows.Forms.TextBox()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.bLog = New System.Windows.Forms.Button()
@@ -94,15 +94,15 @@ Partial Class Form1
         Me.bRefresh.Text = "Refresh"
         Me.bRefresh.UseVisualStyleBackColor = True
         '
-        'bCopyURL
+        'bTestURL
         '
-        Me.bCopyURL.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.bCopyURL.Location = New System.Drawing.Point(289, 367)
-        Me.bCopyURL.Name = "bCopyURL"
-        Me.bCopyURL.Size = New System.Drawing.Size(75, 23)
-        Me.bCopyURL.TabIndex = 3
-        Me.bCopyURL.Text = "Test URL"
-        Me.bCopyURL.UseVisualStyleBackColor = True
+        Me.bTestURL.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.bTestURL.Location = New System.Drawing.Point(289, 367)
+        Me.bTestURL.Name = "bTestURL"
+        Me.bTestURL.Size = New System.Drawing.Size(75, 23)
+        Me.bTestURL.TabIndex = 3
+        Me.bTestURL.Text = "Test URL"
+        Me.bTestURL.UseVisualStyleBackColor = True
         '
         'bSettings
         '
@@ -163,15 +163,15 @@ Partial Class Form1
         Me.Label1.TabIndex = 10
         Me.Label1.Text = "Working Dir:"
         '
-        'Button1
+        'bRemovePath
         '
-        Me.Button1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button1.Location = New System.Drawing.Point(815, 367)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(25, 23)
-        Me.Button1.TabIndex = 11
-        Me.Button1.Text = "X"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.bRemovePath.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.bRemovePath.Location = New System.Drawing.Point(815, 367)
+        Me.bRemovePath.Name = "bRemovePath"
+        Me.bRemovePath.Size = New System.Drawing.Size(25, 23)
+        Me.bRemovePath.TabIndex = 11
+        Me.bRemovePath.Text = "X"
+        Me.bRemovePath.UseVisualStyleBackColor = True
         '
         'tbSearch
         '
@@ -252,14 +252,14 @@ Partial Class Form1
         Me.Controls.Add(Me.bLog)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.tbSearch)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.bRemovePath)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.bBrowse)
         Me.Controls.Add(Me.cbWorkingPath)
         Me.Controls.Add(Me.bExport)
         Me.Controls.Add(Me.bRegister)
         Me.Controls.Add(Me.bSettings)
-        Me.Controls.Add(Me.bCopyURL)
+        Me.Controls.Add(Me.bTestURL)
         Me.Controls.Add(Me.bRefresh)
         Me.Controls.Add(Me.lvComponents)
         Me.MinimumSize = New System.Drawing.Size(868, 440)
@@ -275,14 +275,14 @@ Partial Class Form1
     Friend WithEvents chVersion As System.Windows.Forms.ColumnHeader
     Friend WithEvents chType As System.Windows.Forms.ColumnHeader
     Friend WithEvents bRefresh As System.Windows.Forms.Button
-    Friend WithEvents bCopyURL As System.Windows.Forms.Button
+    Friend WithEvents bTestURL As System.Windows.Forms.Button
     Friend WithEvents bSettings As System.Windows.Forms.Button
     Friend WithEvents bRegister As System.Windows.Forms.Button
     Friend WithEvents bExport As System.Windows.Forms.Button
     Friend WithEvents cbWorkingPath As System.Windows.Forms.ComboBox
     Friend WithEvents bBrowse As System.Windows.Forms.Button
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents bRemovePath As System.Windows.Forms.Button
     Friend WithEvents tbSearch As System.Windows.Forms.TextBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents chRegistered As System.Windows.Forms.ColumnHeader

@@ -355,7 +355,7 @@ Public Class Form1
         lvComponents.Focus()
     End Sub
 
-    Private Sub bTestURL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bCopyURL.Click
+    Private Sub bTestURL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bTestURL.Click
         For Each lvi As ListViewItem In lvComponents.SelectedItems
             Dim sig As String
             Dim url As String = defGetmodUrl
@@ -648,7 +648,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub bRemovePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bRemovePath.Click
         cbWorkingPath.Items.Remove(cbWorkingPath.Text)
 
 

@@ -41,10 +41,10 @@ Partial Class vmod
         Me.Label6 = New System.Windows.Forms.Label()
         Me.cbAuto = New System.Windows.Forms.CheckBox()
         Me.Label7 = New System.Windows.Forms.Label()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.bBrowseRfm = New System.Windows.Forms.Button()
         Me.tbrFmPath = New System.Windows.Forms.TextBox()
         Me.Label8 = New System.Windows.Forms.Label()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.bBrowseIcon = New System.Windows.Forms.Button()
         Me.tbIconPath = New System.Windows.Forms.TextBox()
         Me.TableLayoutPanel1.SuspendLayout()
         Me.SuspendLayout()
@@ -221,14 +221,14 @@ Partial Class vmod
         Me.Label7.TabIndex = 19
         Me.Label7.Text = "rFm"
         '
-        'Button1
+        'bBrowseRfm
         '
-        Me.Button1.Location = New System.Drawing.Point(454, 282)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(75, 23)
-        Me.Button1.TabIndex = 18
-        Me.Button1.Text = "Browse"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.bBrowseRfm.Location = New System.Drawing.Point(454, 282)
+        Me.bBrowseRfm.Name = "bBrowseRfm"
+        Me.bBrowseRfm.Size = New System.Drawing.Size(75, 23)
+        Me.bBrowseRfm.TabIndex = 18
+        Me.bBrowseRfm.Text = "Browse"
+        Me.bBrowseRfm.UseVisualStyleBackColor = True
         '
         'tbrFmPath
         '
@@ -246,14 +246,14 @@ Partial Class vmod
         Me.Label8.TabIndex = 22
         Me.Label8.Text = "Icon"
         '
-        'Button2
+        'bBrowseIcon
         '
-        Me.Button2.Location = New System.Drawing.Point(454, 311)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(75, 23)
-        Me.Button2.TabIndex = 21
-        Me.Button2.Text = "Browse"
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.bBrowseIcon.Location = New System.Drawing.Point(454, 311)
+        Me.bBrowseIcon.Name = "bBrowseIcon"
+        Me.bBrowseIcon.Size = New System.Drawing.Size(75, 23)
+        Me.bBrowseIcon.TabIndex = 21
+        Me.bBrowseIcon.Text = "Browse"
+        Me.bBrowseIcon.UseVisualStyleBackColor = True
         '
         'tbIconPath
         '
@@ -270,10 +270,10 @@ Partial Class vmod
         Me.CancelButton = Me.Cancel_Button
         Me.ClientSize = New System.Drawing.Size(541, 415)
         Me.Controls.Add(Me.Label8)
-        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.bBrowseIcon)
         Me.Controls.Add(Me.tbIconPath)
         Me.Controls.Add(Me.Label7)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.bBrowseRfm)
         Me.Controls.Add(Me.tbrFmPath)
         Me.Controls.Add(Me.cbAuto)
         Me.Controls.Add(Me.Label6)
@@ -322,10 +322,10 @@ Partial Class vmod
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents cbAuto As System.Windows.Forms.CheckBox
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents bBrowseRfm As System.Windows.Forms.Button
     Friend WithEvents tbrFmPath As System.Windows.Forms.TextBox
     Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents bBrowseIcon As System.Windows.Forms.Button
     Friend WithEvents tbIconPath As System.Windows.Forms.TextBox
 
 End Class

@@ -123,7 +123,7 @@ Public Class vmod
         End Try
     End Sub
 
-    Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
+    Private Sub bBrowseRfm_Click(sender As System.Object, e As System.EventArgs) Handles bBrowseRfm.Click
         Dim dialog As New OpenFileDialog
         dialog.Filter = "rFactor rFm (*.rFm)|*.rFm"
         dialog.FilterIndex = 0
@@ -132,7 +132,7 @@ Public Class vmod
         If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then tbrFmPath.Text = dialog.FileName
     End Sub
 
-    Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
+    Private Sub bBrowseIcon_Click(sender As System.Object, e As System.EventArgs) Handles bBrowseIcon.Click
         Dim dialog As New OpenFileDialog
         dialog.Filter = "Icon (*.dds)|*.dds"
         dialog.FilterIndex = 0

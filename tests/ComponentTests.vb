@@ -63,7 +63,7 @@ Public Class ComponentTests
         SelectOnly(main.lvComponents, "J7 Car")
 
         Try
-            main.bCopyURL.PerformClick()
+            main.bTestURL.PerformClick()
         Catch ex As ComponentModel.Win32Exception
             ' Mono starts no browser for an address.
         End Try

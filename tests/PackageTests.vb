@@ -86,8 +86,8 @@ Public Class PackageTests
                        versions.Add(other & " " & dialog.tbVersion.Text)
                    Next
                    ' Cancelled browses keep the rFm and icon paths that OK copies.
-                   dialog.Button1.PerformClick()
-                   dialog.Button2.PerformClick()
+                   dialog.bBrowseRfm.PerformClick()
+                   dialog.bBrowseIcon.PerformClick()
                    dialog.OK_Button.PerformClick()
                End Sub, CloseIt, CloseIt)
 
