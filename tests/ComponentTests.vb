@@ -6,28 +6,28 @@ Public Class ComponentTests
     <Fact>
     Public Sub ListsInstalledComponentsAndPointsRegisteredOnesAtTheDownloadAddress()
         Dim dataPath As String = NewDataPath()
-        Dim car As String = Component(dataPath, "Vehicles", "J3 Car", 2, "J3CAR")
-        Component(dataPath, "Locations", "J3 Track", 1, "J3TRACK")
-        Component(dataPath, "HUD", "J3 Hud", 4, "J3HUD")
-        Register("J3CAR", "J3 Car", "http://files.example/j3car.rfcmp")
-        Download("J3CAR")
+        Dim car As String = Component(dataPath, "Vehicles", "Listed Car", 2, "LISTEDCAR")
+        Component(dataPath, "Locations", "Listed Track", 1, "LISTEDTRACK")
+        Component(dataPath, "HUD", "Listed Hud", 4, "LISTEDHUD")
+        Register("LISTEDCAR", "Listed Car", "http://files.example/listedcar.rfcmp")
+        Download("LISTEDCAR")
         ResetRegistry(True, dataPath)
         Dim main As Form1 = StartMain()
 
-        Assert.Equal({"J3 Car|1.0|Vehicle|Yes|1", "J3 Track|1.0|Location|No|0"}, Listed(main))
+        Assert.Equal({"Listed Car|1.0|Vehicle|Yes|1", "Listed Track|1.0|Location|No|0"}, Listed(main))
         Assert.Contains("URL=" & DownloadAddress & vbCrLf, File.ReadAllText(car))
-        Assert.Contains("OrigURL=http://orig.example/J3 Car?v=1" & vbCrLf, File.ReadAllText(car))
+        Assert.Contains("OrigURL=http://orig.example/Listed Car?v=1" & vbCrLf, File.ReadAllText(car))
         main.bRefresh.PerformClick()
-        Assert.Equal({"J3 Car|1.0|Vehicle|Yes|1", "J3 Track|1.0|Location|No|0"}, Listed(main))
+        Assert.Equal({"Listed Car|1.0|Vehicle|Yes|1", "Listed Track|1.0|Location|No|0"}, Listed(main))
 
         main.tbSearch.Text = "TRACK"
-        Assert.Equal({"J3 Track|1.0|Location|No|0"}, Listed(main))
+        Assert.Equal({"Listed Track|1.0|Location|No|0"}, Listed(main))
         main.tbSearch.Text = ""
 
-        SelectOnly(main.lvComponents, "J3 Car")
+        SelectOnly(main.lvComponents, "Listed Car")
         main.bUnReg.PerformClick()
-        Assert.Equal({"J3 Car|1.0|Vehicle|No|0", "J3 Track|1.0|Location|No|0"}, Listed(main))
-        Assert.Contains("URL=http://orig.example/J3 Car?v=1" & vbCrLf, File.ReadAllText(car))
+        Assert.Equal({"Listed Car|1.0|Vehicle|No|0", "Listed Track|1.0|Location|No|0"}, Listed(main))
+        Assert.Contains("URL=http://orig.example/Listed Car?v=1" & vbCrLf, File.ReadAllText(car))
         Assert.DoesNotContain("OrigURL", File.ReadAllText(car))
         main.Close()
     End Sub
@@ -35,39 +35,39 @@ Public Class ComponentTests
     <Fact>
     Public Sub RegisteredOnlyListsTheAccountsRegistrationsAndUnregisters()
         Dim dataPath As String = NewDataPath()
-        Register("J4ONE", "J4 One", "http://files.example/j4one.rfcmp")
-        Register("J4TWO", "J4 Two", "http://files.example/j4two.rfcmp")
-        Download("J4TWO")
+        Register("REMOTEONE", "Remote One", "http://files.example/remoteone.rfcmp")
+        Register("REMOTETWO", "Remote Two", "http://files.example/remotetwo.rfcmp")
+        Download("REMOTETWO")
         ResetRegistry(True, dataPath)
         Dim main As Form1 = StartMain()
-        main.tbSearch.Text = "j4"
+        main.tbSearch.Text = "remote"
 
         main.cbInstalledOnly.Checked = False
-        Assert.Equal({"J4 One|1.0|Vehicle|Yes|0", "J4 Two|1.0|Vehicle|Yes|1"}, Listed(main))
+        Assert.Equal({"Remote One|1.0|Vehicle|Yes|0", "Remote Two|1.0|Vehicle|Yes|1"}, Listed(main))
         Assert.False(main.bExport.Enabled)
         Assert.False(main.bPackager.Enabled)
 
-        SelectOnly(main.lvComponents, "J4 One")
+        SelectOnly(main.lvComponents, "Remote One")
         main.bUnReg.PerformClick()
-        Assert.Equal({"J4 Two|1.0|Vehicle|Yes|1"}, Listed(main))
+        Assert.Equal({"Remote Two|1.0|Vehicle|Yes|1"}, Listed(main))
         main.Close()
     End Sub
 
     <Fact>
     Public Sub TestUrlCopiesTheDownloadAddressWithTheSignature()
         Dim dataPath As String = NewDataPath()
-        Component(dataPath, "Vehicles", "J7 Car", 2, "J7CAR")
-        Register("J7CAR", "J7 Car", "http://files.example/j7car.rfcmp")
+        Component(dataPath, "Vehicles", "Tested Car", 2, "TESTEDCAR")
+        Register("TESTEDCAR", "Tested Car", "http://files.example/testedcar.rfcmp")
         ResetRegistry(True, dataPath)
         Dim main As Form1 = StartMain()
-        SelectOnly(main.lvComponents, "J7 Car")
+        SelectOnly(main.lvComponents, "Tested Car")
 
         Try
             main.bTestURL.PerformClick()
         Catch ex As ComponentModel.Win32Exception
             ' Mono starts no browser for an address.
         End Try
-        Assert.Equal(DownloadAddress & "?sig=J7CAR", Clipboard.GetText())
+        Assert.Equal(DownloadAddress & "?sig=TESTEDCAR", Clipboard.GetText())
         main.Close()
     End Sub
 

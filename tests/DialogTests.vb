@@ -6,11 +6,11 @@ Public Class DialogTests
     <Fact>
     Public Sub DownloadUrlsDialogListsEditsAndSendsTheUrlsOrUnregistersWhenEmpty()
         Dim dataPath As String = NewDataPath()
-        Component(dataPath, "Vehicles", "J5 Car", 2, "J5CAR")
-        Register("J5CAR", "", "http://files.example/j5-old.rfcmp")
+        Component(dataPath, "Vehicles", "Urls Car", 2, "URLSCAR")
+        Register("URLSCAR", "", "http://files.example/urls-old.rfcmp")
         ResetRegistry(True, dataPath)
         Dim main As Form1 = StartMain()
-        SelectOnly(main.lvComponents, "J5 Car")
+        SelectOnly(main.lvComponents, "Urls Car")
         Dim listed As New List(Of String)
         Answer(Sub(f)
                    Dim dialog As URLs = f
@@ -22,15 +22,15 @@ Public Class DialogTests
                End Sub,
                Sub(f)
                    Dim newUrl As NewURL = f
-                   newUrl.tbURL.Text = "http://files.example/j5-new.rfcmp"
+                   newUrl.tbURL.Text = "http://files.example/urls-new.rfcmp"
                    newUrl.cbEnabled.Checked = True
                    newUrl.OK_Button.PerformClick()
                End Sub)
         main.bRegister.PerformClick()
 
-        Assert.Equal({"Yes|http://files.example/j5-old.rfcmp"}, listed)
-        Assert.Equal("[{""url"":""http://files.example/j5-new.rfcmp"",""enabled"":1,""downloads"":""0""}]", New WebClient().DownloadString(Service("listurls.php") & "&sig=J5CAR"))
-        Assert.Contains("""sig"":""J5CAR"",""url"":""http://getmod.zensalia-racing.example/dl/tester"",""username"":""tester"",""description"":""J5 Car""", New WebClient().DownloadString(Service("listwithver.php")))
+        Assert.Equal({"Yes|http://files.example/urls-old.rfcmp"}, listed)
+        Assert.Equal("[{""url"":""http://files.example/urls-new.rfcmp"",""enabled"":1,""downloads"":""0""}]", New WebClient().DownloadString(Service("listurls.php") & "&sig=URLSCAR"))
+        Assert.Contains("""sig"":""URLSCAR"",""url"":""http://getmod.zensalia-racing.example/dl/tester"",""username"":""tester"",""description"":""Urls Car""", New WebClient().DownloadString(Service("listwithver.php")))
 
         Answer(Sub(f)
                    Dim dialog As URLs = f
@@ -39,19 +39,19 @@ Public Class DialogTests
                    dialog.OK_Button.PerformClick()
                End Sub)
         main.bRegister.PerformClick()
-        Assert.DoesNotContain("J5CAR", New WebClient().DownloadString(Service("listwithver.php")))
+        Assert.DoesNotContain("URLSCAR", New WebClient().DownloadString(Service("listwithver.php")))
         main.Close()
     End Sub
 
     <Fact>
     Public Sub DownloadUrlsOfAMultiCmpModOpensTheDialogForEachOfItsComponents()
         Dim dataPath As String = NewDataPath()
-        Component(dataPath, "Vehicles", "J5M Car", 2, "J5MCAR")
-        Component(dataPath, "Locations", "J5M Track", 1, "J5MTRACK")
-        MultiCmpMod(dataPath, "J5Mod", "J5M Car:2", "J5M Track:1")
+        Component(dataPath, "Vehicles", "Each Car", 2, "EACHCAR")
+        Component(dataPath, "Locations", "Each Track", 1, "EACHTRACK")
+        MultiCmpMod(dataPath, "EachMod", "Each Car:2", "Each Track:1")
         ResetRegistry(True, dataPath)
         Dim main As Form1 = StartMain()
-        SelectOnly(main.lvComponents, "J5Mod")
+        SelectOnly(main.lvComponents, "EachMod")
         Dim sigs As New List(Of String)
         Dim cancel As Action(Of Form) = Sub(f)
                                             sigs.Add(CType(f, URLs).sig)
@@ -60,22 +60,22 @@ Public Class DialogTests
         Answer(cancel, cancel)
         main.bRegister.PerformClick()
 
-        Assert.Equal({"J5MCAR", "J5MTRACK"}, sigs.OrderBy(Function(s) s))
-        Assert.DoesNotContain("J5M", New WebClient().DownloadString(Service("listwithver.php")))
+        Assert.Equal({"EACHCAR", "EACHTRACK"}, sigs.OrderBy(Function(s) s))
+        Assert.DoesNotContain("EACH", New WebClient().DownloadString(Service("listwithver.php")))
         main.Close()
     End Sub
 
     <Fact>
     Public Sub LogListsDownloadsWithInGameOnlyForTheGamesClient()
-        Register("J8CAR", "J8 Car", "http://files.example/j8car.rfcmp")
-        Download("J8CAR", "ISI nMotor")
-        Download("J8CAR")
+        Register("LOGGEDCAR", "Logged Car", "http://files.example/loggedcar.rfcmp")
+        Download("LOGGEDCAR", "ISI nMotor")
+        Download("LOGGEDCAR")
         ResetRegistry(True, NewDataPath())
         Dim main As Form1 = StartMain()
         Dim rows As New List(Of String)
         Answer(Sub(f)
                    For Each item As ListViewItem In CType(f, Log).lvLog.Items
-                       If item.SubItems(3).Text.Contains("j8car") Then rows.Add(item.SubItems(1).Text & "|" & item.SubItems(2).Text)
+                       If item.SubItems(3).Text.Contains("loggedcar") Then rows.Add(item.SubItems(1).Text & "|" & item.SubItems(2).Text)
                    Next
                    f.Close()
                End Sub)
@@ -99,23 +99,23 @@ Public Class DialogTests
     <Fact>
     Public Sub ModsListsTheManifestsModsAndDeletesOne()
         Dim dataPath As String = NewDataPath()
-        Dim modFile As String = MultiCmpMod(dataPath, "J9Mod")
+        Dim modFile As String = MultiCmpMod(dataPath, "DeletedMod")
         MultiCmpMod(dataPath, "All Tracks & Cars")
-        Dim rfm As String = WriteMft(dataPath, Path.Combine("Installed", "rFm"), "J9Mod.rfm", "rfm")
+        Dim rfm As String = WriteMft(dataPath, Path.Combine("Installed", "rFm"), "DeletedMod.rfm", "rfm")
         ResetRegistry(True, dataPath)
         Dim main As Form1 = StartMain()
         Dim rows As New List(Of String)
         Answer(Sub(f)
                    Dim mods As dMods = f
                    rows.AddRange(mods.lvMods.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(1).Text))
-                   SelectOnly(mods.lvMods, "J9Mod")
+                   SelectOnly(mods.lvMods, "DeletedMod")
                    mods.bDelMod.PerformClick()
                    rows.Add(mods.lvMods.Items.Count)
                    f.Close()
                End Sub)
         main.bMods.PerformClick()
 
-        Assert.Equal({"J9Mod|2.0", "0"}, rows)
+        Assert.Equal({"DeletedMod|2.0", "0"}, rows)
         Assert.False(File.Exists(modFile))
         Assert.False(File.Exists(rfm))
         main.Close()

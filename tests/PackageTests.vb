@@ -24,21 +24,21 @@ Public Class PackageTests
     <Fact>
     Public Sub ExportWritesCmpInfoForEachComponentOfTheMod()
         Dim dataPath As String = NewDataPath()
-        Dim car As String = Component(dataPath, "Vehicles", "J10 Car", 2, "J10CAR")
-        MultiCmpMod(dataPath, "J10Mod", "J10 Car:2")
+        Dim car As String = Component(dataPath, "Vehicles", "Exported Car", 2, "EXPORTEDCAR")
+        MultiCmpMod(dataPath, "ExportedMod", "Exported Car:2")
         WithMas2(dataPath)
         Dim roaming As String = NewProfile(), output As String = NewDataPath(False)
         ResetRegistry(True, dataPath)
         Dim main As Form1 = StartMain()
-        SelectOnly(main.lvComponents, "J10Mod")
+        SelectOnly(main.lvComponents, "ExportedMod")
         Answer(ChooseFolder(output))
 
         Assert.Throws(Of ComponentModel.Win32Exception)(Sub() main.bExport.PerformClick())
         Dim cmpInfo As String() = File.ReadAllLines(Path.Combine(roaming, "cmpinfo.dat"))
-        Assert.Equal({"[Component]", "Name=J10 Car", "Type=2", "Version=1.0"}, cmpInfo.Take(4))
+        Assert.Equal({"[Component]", "Name=Exported Car", "Type=2", "Version=1.0"}, cmpInfo.Take(4))
         Assert.Contains("URL=" & DownloadAddress, cmpInfo)
-        Assert.Contains("Location=" & output & "\J10_Car_v1.0.rfcmp", cmpInfo)
-        Assert.Equal({"NumMASFiles=1", "MASFile=" & Path.GetDirectoryName(car) & "\J10CAR.mas"}, cmpInfo.SkipWhile(Function(l) Not l.StartsWith("NumMAS")).Take(2))
+        Assert.Contains("Location=" & output & "\Exported_Car_v1.0.rfcmp", cmpInfo)
+        Assert.Equal({"NumMASFiles=1", "MASFile=" & Path.GetDirectoryName(car) & "\EXPORTEDCAR.mas"}, cmpInfo.SkipWhile(Function(l) Not l.StartsWith("NumMAS")).Take(2))
         main.Close()
     End Sub
 
@@ -56,16 +56,16 @@ Public Class PackageTests
     <Fact>
     Public Sub BuildVModFillsTheSavedModAndWritesPkgInfoOrSaysWhatIsMissing()
         Dim dataPath As String = NewDataPath()
-        Pack(Component(dataPath, "Vehicles", "J12 Car", 2, "J12CAR"), "J12CAR", "car.veh", "Description=""J12 Racer""" & vbCrLf)
-        Pack(Component(dataPath, "Locations", "J12 Track", 1, "J12TRACK"), "J12TRACK", "track.gdb", "EventName = J12 Event" & vbCrLf)
-        MultiCmpMod(dataPath, "J12Pack", "J12 Car:2", "J12 Track:1")
+        Pack(Component(dataPath, "Vehicles", "Built Car", 2, "BUILTCAR"), "BUILTCAR", "car.veh", "Description=""Built Racer""" & vbCrLf)
+        Pack(Component(dataPath, "Locations", "Built Track", 1, "BUILTTRACK"), "BUILTTRACK", "track.gdb", "EventName = Built Event" & vbCrLf)
+        MultiCmpMod(dataPath, "BuiltPack", "Built Car:2", "Built Track:1")
         Dim roaming As String = NewProfile(), files As String = NewDataPath(False)
         File.WriteAllText(Path.Combine(files, "icon.dds"), "icon")
         File.WriteAllText(Path.Combine(files, "mod.rfm"), "rfm")
         ResetRegistry(True, dataPath)
         Dim today As String = DateTime.Now.ToString("yy") & "." & DateTime.Now.ToString("MMdd")
         ' Mono's registry keeps subkey names in lower case, so the saved mods are named so.
-        For Each saved As String() In {({"j12mod", today & "3"}), ({"j12same", today}), ({"j12old", "20.0101"})}
+        For Each saved As String() In {({"builtmod", today & "3"}), ({"builtsame", today}), ({"builtold", "20.0101"})}
             Dim modKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & saved(0))
             modKey.SetValue("author", "Tester")
             modKey.SetValue("filepath", Path.Combine(files, saved(0) & ".rfmod"))
@@ -73,15 +73,15 @@ Public Class PackageTests
             modKey.SetValue("iconpath", Path.Combine(files, "icon.dds"))
             modKey.SetValue("version", saved(1))
         Next
-        Registry.CurrentUser.CreateSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\j12none").SetValue("author", "Tester")
-        Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr", True).SetValue("lastMod", "j12mod")
+        Registry.CurrentUser.CreateSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\builtnone").SetValue("author", "Tester")
+        Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr", True).SetValue("lastMod", "builtmod")
         Dim main As Form1 = StartMain()
-        SelectOnly(main.lvComponents, "J12Pack")
+        SelectOnly(main.lvComponents, "BuiltPack")
         Dim versions As New List(Of String)
         Answer(Sub(f)
                    Dim dialog As vmod = f
                    versions.Add(dialog.cbMods.Text & " " & dialog.tbAuth.Text & " " & dialog.tbVersion.Text)
-                   For Each other As String In {"j12same", "j12old", "j12none", "j12mod"}
+                   For Each other As String In {"builtsame", "builtold", "builtnone", "builtmod"}
                        dialog.cbMods.SelectedItem = other
                        versions.Add(other & " " & dialog.tbVersion.Text)
                    Next
@@ -92,15 +92,15 @@ Public Class PackageTests
                End Sub, CloseIt, CloseIt)
 
         Assert.Throws(Of ComponentModel.Win32Exception)(Sub() main.buildvMod())
-        Assert.Equal({"j12mod Tester " & today & "4", "j12same " & today & "1", "j12old " & today, "j12none " & today, "j12mod " & today & "4"}, versions)
+        Assert.Equal({"builtmod Tester " & today & "4", "builtsame " & today & "1", "builtold " & today, "builtnone " & today, "builtmod " & today & "4"}, versions)
         Dim pkgInfo As String() = File.ReadAllLines(Path.Combine(roaming, "pkginfo.dat"))
-        Dim rfmMas As String = Path.Combine(Path.GetTempPath, "getmodmgr\j12mod.mas")
+        Dim rfmMas As String = Path.Combine(Path.GetTempPath, "getmodmgr\builtmod.mas")
         Assert.Contains("RFM=" & rfmMas, pkgInfo)
         Assert.True(File.Exists(rfmMas))
-        Assert.Equal({"NumTrackFiles=1", "Track=""J12 Track v1.0,0"" ""J12 Event,1""", "NumVehicleFiles=1", "Vehicle=""J12 Car v1.0,0"" ""J12 Racer,1"""},
+        Assert.Equal({"NumTrackFiles=1", "Track=""Built Track v1.0,0"" ""Built Event,1""", "NumVehicleFiles=1", "Vehicle=""Built Car v1.0,0"" ""Built Racer,1"""},
                      pkgInfo.SkipWhile(Function(l) Not l.StartsWith("NumTrack")).Take(4))
 
-        SelectOnly(main.lvComponents, "J12 Car")
+        SelectOnly(main.lvComponents, "Built Car")
         Dim messages As New List(Of String)
         File.WriteAllText(Path.Combine(roaming, "pkginfo.dat"), "own")
         Answer(Sub(f) CType(f, vmod).OK_Button.PerformClick(), Note(messages))
