@@ -29,7 +29,7 @@ Partial Class vmod
         Me.tbAuth = New System.Windows.Forms.TextBox()
         Me.tbURL = New System.Windows.Forms.TextBox()
         Me.tbDesc = New System.Windows.Forms.TextBox()
-        Me.tbOutFolder = New System.Windows.Forms.TextBox()
+        Me.tbFilePath = New System.Windows.Forms.TextBox()
         Me.bBrowse = New System.Windows.Forms.Button()
         Me.cbMods = New System.Windows.Forms.ComboBox()
         Me.bDelete = New System.Windows.Forms.Button()
@@ -113,12 +113,12 @@ Partial Class vmod
         Me.tbDesc.Size = New System.Drawing.Size(454, 162)
         Me.tbDesc.TabIndex = 5
         '
-        'tbOutFolder
+        'tbFilePath
         '
-        Me.tbOutFolder.Location = New System.Drawing.Point(75, 342)
-        Me.tbOutFolder.Name = "tbOutFolder"
-        Me.tbOutFolder.Size = New System.Drawing.Size(373, 20)
-        Me.tbOutFolder.TabIndex = 6
+        Me.tbFilePath.Location = New System.Drawing.Point(75, 342)
+        Me.tbFilePath.Name = "tbFilePath"
+        Me.tbFilePath.Size = New System.Drawing.Size(373, 20)
+        Me.tbFilePath.TabIndex = 6
         '
         'bBrowse
         '
@@ -285,7 +285,7 @@ Partial Class vmod
         Me.Controls.Add(Me.bDelete)
         Me.Controls.Add(Me.cbMods)
         Me.Controls.Add(Me.bBrowse)
-        Me.Controls.Add(Me.tbOutFolder)
+        Me.Controls.Add(Me.tbFilePath)
         Me.Controls.Add(Me.tbDesc)
         Me.Controls.Add(Me.tbURL)
         Me.Controls.Add(Me.tbAuth)
@@ -310,7 +310,7 @@ Partial Class vmod
     Friend WithEvents tbAuth As System.Windows.Forms.TextBox
     Friend WithEvents tbURL As System.Windows.Forms.TextBox
     Friend WithEvents tbDesc As System.Windows.Forms.TextBox
-    Friend WithEvents tbOutFolder As System.Windows.Forms.TextBox
+    Friend WithEvents tbFilePath As System.Windows.Forms.TextBox
     Friend WithEvents bBrowse As System.Windows.Forms.Button
     Friend WithEvents cbMods As System.Windows.Forms.ComboBox
     Friend WithEvents bDelete As System.Windows.Forms.Button

@@ -20,7 +20,7 @@ Public Class vmod
         auth = tbAuth.Text
         desc = tbDesc.Text
         url = tbURL.Text
-        path = tbOutFolder.Text
+        path = tbFilePath.Text
         autobuild = cbAuto.Checked
         ' The folder is emptied and recreated so the "*.*" passed to the tool packs only the files
         ' of this build.
@@ -67,14 +67,14 @@ Public Class vmod
 
     Private Sub bBrowse_Click(sender As System.Object, e As System.EventArgs) Handles bBrowse.Click
         Dim dialog As New SaveFileDialog
-        If tbOutFolder.Text <> "" Then
-            dialog.InitialDirectory = System.IO.Path.GetDirectoryName(tbOutFolder.Text)
+        If tbFilePath.Text <> "" Then
+            dialog.InitialDirectory = System.IO.Path.GetDirectoryName(tbFilePath.Text)
         End If
         dialog.Filter = "rFactor Mods (*.rfmod)|*.rfmod"
         dialog.FilterIndex = 0
         dialog.FileName = modName
         dialog.RestoreDirectory = True
-        If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then tbOutFolder.Text = dialog.FileName
+        If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then tbFilePath.Text = dialog.FileName
     End Sub
 
     Private Sub cbMods_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cbMods.SelectedIndexChanged
@@ -82,7 +82,7 @@ Public Class vmod
         reg.SetValue("lastMod", cbMods.Text)
         tbAuth.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("author")
         tbDesc.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("desc")
-        tbOutFolder.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("filepath")
+        tbFilePath.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("filepath")
         tbrFmPath.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("rfmpath")
         tbIconPath.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("iconpath")
         tbURL.Text = Registry.CurrentUser.OpenSubKey("Software\Zalmevia Brisabex\GetModMgr\Mods\" & cbMods.Text, True).GetValue("url")
